@@ -1,4 +1,27 @@
 Imports Microsoft.Win32
+Public Enum DecoderType
+    Mylaps
+    MylapsLAN
+    ICTag
+End Enum
+
+Public Class PassingDataMylaps
+    Property ReciveDateTime As DateTime
+    Property DecoderID As Integer
+    Property RecordSeqNum As UInt32
+    Property TransponderNumber As String
+    Property TimeInSeconds As Long
+    Property NumberOfHit As Integer
+    Property SignalStrength As Integer
+End Class
+
+Public Class StatusDataMylaps
+    Property ReciveDateTime As DateTime
+    Property DecoderID As Integer
+    Property RecordSeqNum As UInt32
+    Property NoiseValue As Integer
+End Class
+
 Public Class TimeDataMylaps
     Property ReciveDateTime As DateTime
     Property DecoderID As Integer

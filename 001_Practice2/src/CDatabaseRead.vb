@@ -52,14 +52,14 @@ Public Class CDatabaseRead
         ' Read Only blocks writes through this connection. Busy Timeout 3000 makes a read wait
         ' up to 3 s for a writer's lock before failing.
         Dim connStr1 As String = "Version=3;Compress=True;Pooling=True;JournalMode=Persist;Busy Timeout=3000;Read Only=True;" &
-                                 "Password=" & "DB_PASSWORD" & ";" &
+                                 "Password=" & "YOUR_DB_PASSWORD" & ";" &
                                  "Data Source=" & DBFileName & ".db;"
         Try
             If _connection.State <> ConnectionState.Open AndAlso IO.File.Exists(DBFileName & ".db") Then
                 _connection.ConnectionString = connStr1 & "New=False"
                 ' The password is set again on the connection before Open so the encrypted
                 ' file can be read.
-                _connection.SetPassword("DB_PASSWORD")
+                _connection.SetPassword("YOUR_DB_PASSWORD")
                 _connection.Open()
             End If
         Catch ex As Exception

@@ -64,7 +64,7 @@ Public Class CDatabaseWrite
     Private Sub OpenDB()
         ' Busy Timeout=3000 lets a statement wait up to 3 seconds for a lock held by another
         ' connection to the same file before failing as busy.
-        Dim tConString As String = "Version=3;Compress=True;Pooling=True;JournalMode=Persist;Busy Timeout=3000;Password=<db-password>;Data Source=" & DBFileName & ".db;"
+        Dim tConString As String = "Version=3;Compress=True;Pooling=True;JournalMode=Persist;Busy Timeout=3000;Password=YOUR_DB_PASSWORD;Data Source=" & DBFileName & ".db;"
         Try
             ' CloseDB does nothing, so the connection stays open between calls. This opens only on
             ' first use or after Shutdown.
@@ -74,7 +74,7 @@ Public Class CDatabaseWrite
                 _connection.ConnectionString = tConString & "New=False"
                 ' SetPassword must come before Open, because System.Data.SQLite rejects it on an
                 ' open connection.
-                _connection.SetPassword("<db-password>")
+                _connection.SetPassword("YOUR_DB_PASSWORD")
                 _connection.Open()
                 ' A freshly opened connection has no transaction, so any flag left over from
                 ' before Shutdown is cleared.
@@ -131,12 +131,12 @@ Public Class CDatabaseWrite
     ''' </summary>
     Private Sub OpenDBNew()
         ' Open new DB
-        Dim tConString As String = "Version=3;Compress=True;Pooling=True;JournalMode=Persist;Busy Timeout=3000;Password=<db-password>;Data Source=" & DBFileName & ".db;"
+        Dim tConString As String = "Version=3;Compress=True;Pooling=True;JournalMode=Persist;Busy Timeout=3000;Password=YOUR_DB_PASSWORD;Data Source=" & DBFileName & ".db;"
         Try
             If _connection.State <> ConnectionState.Open Then
                 ' Open reaches this only when the file does not exist.
                 _connection.ConnectionString = tConString & "New=True"
-                _connection.SetPassword("<db-password>")
+                _connection.SetPassword("YOUR_DB_PASSWORD")
                 _connection.Open()
                 _inTransaction = False
             End If

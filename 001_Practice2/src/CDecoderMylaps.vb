@@ -53,74 +53,7 @@ Public Class CDecoderMylaps
             While CType(sender, SerialPort).IsOpen And CType(sender, SerialPort).BytesToRead > 0
                 ' データを読み込む
                 strData = CType(sender, SerialPort).ReadLine()
-                ' データをタブ区切りの文字列に変換
-                strData = strData.Replace(" ", vbTab)
-
-                ' 受信データの種別を判定
-                ' Record types
-                ' @	Transponder number and time
-                If strData.Substring(1, 1) = "@" Then
-                    ' @を取得した場合
-                    Dim pd As PassingDataMylaps = New PassingDataMylaps
-                    With pd
-                        .ReciveDateTime = Now()
-                        .DecoderID = strData.Split(vbTab)(1)
-                        .RecordSeqNum = strData.Split(vbTab)(2)
-                        .TransponderNumber = strData.Split(vbTab)(3)
-                        ' Decoder seconds are stored as whole milliseconds, for example "12.345"
-                        ' gives 12345.
-                        .TimeInSeconds = CType(CDbl(strData.Split(vbTab)(4)) * 1000, Long)
-                        .NumberOfHit = strData.Split(vbTab)(5)
-                        .SignalStrength = strData.Split(vbTab)(6)
-                    End With
-                    DecoderIDMylaps = pd.DecoderID
-
-                    ' キューに入れる
-                    PassDataQ.Enqueue(pd)
-
-                ElseIf strData.Substring(1, 1) = "#" Then
-                    ' #を取得した場合
-                    Dim sd As StatusDataMylaps = New StatusDataMylaps
-                    With sd
-                        .ReciveDateTime = Now()
-                        .DecoderID = strData.Split(vbTab)(1)
-                        .RecordSeqNum = strData.Split(vbTab)(2)
-                        .NoiseValue = strData.Split(vbTab)(3)
-                    End With
-
-                    DecoderIDMylaps = sd.DecoderID
-
-                    ' キューに入れる
-                    StatusDataQMylaps.Enqueue(sd)
-
-                    ' 接続していることにする
-                    _DecoderConnected = True
-                    ' Only '#' status records keep the link alive. WatchDogProcess clears this
-                    ' flag and marks the decoder disconnected if no status record arrives within
-                    ' one 8000 ms tick.
-                    WatchDogClear = True
-
-                ElseIf strData.Substring(1, 1) = "$" Then
-
-                    ' $を取得し，タイプが10の場合
-                    If CInt(strData.Split(vbTab)(3)) = 10 Then
-                        Dim td As TimeDataMylaps = New TimeDataMylaps
-                        With td
-                            .ReciveDateTime = Now()
-                            .DecoderID = strData.Split(vbTab)(1)
-                            .RecordSeqNum = strData.Split(vbTab)(2)
-                            .TimeInSeconds = CType(CDbl(strData.Split(vbTab)(4)) * 1000, Long)
-                        End With
-
-                        DecoderIDMylaps = td.DecoderID
-
-                        ' キューに入れる
-                        TimeDataQMylaps.Enqueue(td)
-                    End If
-                Else
-                    ' その他は保留
-
-                End If
+                ParseRecord(strData)
             End While
 
         Catch ex As Exception
@@ -133,7 +66,81 @@ Public Class CDecoderMylaps
 
     End Sub
 
-    Private Sub SendGetTimeCmd()
+    ''' <summary>
+    ''' Handles one record line as the decoder sends it; the LAN decoder calls it too.
+    ''' </summary>
+    Protected Sub ParseRecord(ByVal strData As String)
+        ' データをタブ区切りの文字列に変換
+        strData = strData.Replace(" ", vbTab)
+
+        ' 受信データの種別を判定
+        ' Record types
+        ' @	Transponder number and time
+        If strData.Substring(1, 1) = "@" Then
+            ' @を取得した場合
+            Dim pd As PassingDataMylaps = New PassingDataMylaps
+            With pd
+                .ReciveDateTime = Now()
+                .DecoderID = strData.Split(vbTab)(1)
+                .RecordSeqNum = strData.Split(vbTab)(2)
+                .TransponderNumber = strData.Split(vbTab)(3)
+                ' Decoder seconds are stored as whole milliseconds, for example "12.345"
+                ' gives 12345.
+                .TimeInSeconds = CType(CDbl(strData.Split(vbTab)(4)) * 1000, Long)
+                .NumberOfHit = strData.Split(vbTab)(5)
+                .SignalStrength = strData.Split(vbTab)(6)
+            End With
+            DecoderIDMylaps = pd.DecoderID
+
+            ' キューに入れる
+            PassDataQ.Enqueue(pd)
+
+        ElseIf strData.Substring(1, 1) = "#" Then
+            ' #を取得した場合
+            Dim sd As StatusDataMylaps = New StatusDataMylaps
+            With sd
+                .ReciveDateTime = Now()
+                .DecoderID = strData.Split(vbTab)(1)
+                .RecordSeqNum = strData.Split(vbTab)(2)
+                .NoiseValue = strData.Split(vbTab)(3)
+            End With
+
+            DecoderIDMylaps = sd.DecoderID
+
+            ' キューに入れる
+            StatusDataQMylaps.Enqueue(sd)
+
+            ' 接続していることにする
+            _DecoderConnected = True
+            ' Only '#' status records keep the link alive. WatchDogProcess clears this
+            ' flag and marks the decoder disconnected if no status record arrives within
+            ' one 8000 ms tick.
+            WatchDogClear = True
+
+        ElseIf strData.Substring(1, 1) = "$" Then
+
+            ' $を取得し，タイプが10の場合
+            If CInt(strData.Split(vbTab)(3)) = 10 Then
+                Dim td As TimeDataMylaps = New TimeDataMylaps
+                With td
+                    .ReciveDateTime = Now()
+                    .DecoderID = strData.Split(vbTab)(1)
+                    .RecordSeqNum = strData.Split(vbTab)(2)
+                    .TimeInSeconds = CType(CDbl(strData.Split(vbTab)(4)) * 1000, Long)
+                End With
+
+                DecoderIDMylaps = td.DecoderID
+
+                ' キューに入れる
+                TimeDataQMylaps.Enqueue(td)
+            End If
+        Else
+            ' その他は保留
+
+        End If
+    End Sub
+
+    Protected Overridable Sub SendGetTimeCmd()
         If SerialPortDecoder.IsOpen Then
             ' The decoder ID comes from the last record received, so this request is addressed to
             ' whichever decoder last spoke.
@@ -226,6 +233,17 @@ Public Class CDecoderMylaps
         ' データ受信ハンドラー登録
         AddHandler SerialPortDecoder.DataReceived, AddressOf Me.SerialPortDecoder_DataReceived
 
+        Me.StartProcessing()
+
+        Return True
+
+
+    End Function
+
+    ''' <summary>
+    ''' Starts the pass thread and the status and watchdog timers once the decoder is reached.
+    ''' </summary>
+    Protected Sub StartProcessing()
         ' データ処理スレッド準備
         _passDataProgress = True
         ' The thread runs while _passDataProgress is True. SerialClose clears the flag and joins
@@ -241,11 +259,7 @@ Public Class CDecoderMylaps
 
         ' Watch Dog Timer タイマー処理
         Me.TimerWatchDog.Start()
-
-        Return True
-
-
-    End Function
+    End Sub
 
     Private Sub SerialWrite(ByVal pStr As String)
         Try

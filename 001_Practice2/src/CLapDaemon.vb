@@ -123,7 +123,7 @@ Public Class CLapDaemon
     End Function
 
     Public Sub New()
-        ServerName = "https://lapd.example"
+        ServerName = My.Settings.lapDServerName
         mSID = GetSID()
     End Sub
 

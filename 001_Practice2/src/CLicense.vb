@@ -165,7 +165,7 @@ Public Class CLicense
             Return -1
         End If
 
-        Dim ServerName As String = "https://licence.example"
+        Dim ServerName As String = My.Settings.licenseServerName
         Select Case _AppCode
             Case AppCodeType.Practice
                 ServerName += "/service/practice1.php"

@@ -54,7 +54,7 @@ Public Class CLogger
             Return False
         End If
 
-        Dim ServerName As String = "https://log.example"
+        Dim ServerName As String = My.Settings.logServerName
         Select Case _AppCode
             Case AppCodeType.Practice
                 ServerName += "/practice/pg_status.php"

@@ -1,5 +1,5 @@
 Public Class CNetwork
-    Public Shared ServerName As String = "https://timing-server.example"
+    Public Shared ServerName As String = My.Settings.serverName
     ''' <summary>
     ''' True only if a HEAD request to ServerName gets a response. Any exception from GetResponse,
     ''' including HTTP error statuses, gives False.
