@@ -53,3 +53,63 @@ Public MustInherit Class TempDirTest
         Return pObject.GetType().GetField(pName, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(pObject)
     End Function
 End Class
+
+''' <summary>
+''' A socat pseudo-terminal pair: the program opens A, the decoder stand-in or the test uses B.
+''' </summary>
+Public Class PtyPair
+    Implements IDisposable
+    Public ReadOnly A As String
+    Public ReadOnly B As String
+    Private ReadOnly Socat As Process
+
+    Public Sub New(pDir As String)
+        A = Path.Combine(pDir, "ptyA")
+        B = Path.Combine(pDir, "ptyB")
+        Socat = Process.Start("socat", "pty,raw,echo=0,link=" & A & " pty,raw,echo=0,link=" & B)
+        TempDirTest.WaitFor(Function() File.Exists(A) AndAlso File.Exists(B), 5)
+    End Sub
+
+    Public Sub Write(pText As String)
+        Dim bytes As Byte() = Text.Encoding.ASCII.GetBytes(pText & vbCrLf)
+        Using device As New FileStream(B, FileMode.Open, FileAccess.Write)
+            device.Write(bytes, 0, bytes.Length)
+        End Using
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Try
+            Socat.Kill()
+        Catch
+        End Try
+    End Sub
+End Class
+
+''' <summary>
+''' The decoder stand-in program, fed passings on its standard input.
+''' </summary>
+Public Class DecoderDevice
+    Implements IDisposable
+    Private ReadOnly Device As Process
+
+    Public Sub New(ParamArray pArgs As String())
+        Dim info As New ProcessStartInfo("mono", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DecoderStandIn.exe") & " " & String.Join(" ", pArgs))
+        info.UseShellExecute = False
+        info.RedirectStandardInput = True
+        info.RedirectStandardOutput = True
+        Device = Process.Start(info)
+        If pArgs(0) = "tcp" Then Device.StandardOutput.ReadLine()
+    End Sub
+
+    Public Sub Send(pLine As String)
+        Device.StandardInput.WriteLine(pLine)
+        Device.StandardInput.Flush()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Try
+            Device.Kill()
+        Catch
+        End Try
+    End Sub
+End Class

@@ -43,10 +43,11 @@ Public Class FormMain
         mDecoder.SerialConnect(My.Settings.comPortName)
         mDecoder.RaceStart()
 
+        ' Filled before they are bound, so the grids take their columns from the tables.
+        RefreshLists()
         DataGridViewMain.DataSource = MainTable
         DataGridViewSessions.DataSource = SessionTable
         DataGridViewLaps.DataSource = LapTable
-        RefreshLists()
         TimerDisplay.Start()
     End Sub
 

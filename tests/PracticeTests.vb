@@ -1,0 +1,184 @@
+Imports System.IO
+Imports Practice2
+Imports Xunit
+
+''' <summary>
+''' Practice2 started as the program starts itself (FormMain), with an IC tag reader on a
+''' pseudo-terminal so that no decoder is missing.
+''' </summary>
+Public Class PracticeTests
+    Inherits TempDirTest
+
+    Protected Pty As PtyPair
+    Protected Main As FormMain
+
+    Public Sub New()
+        Practice2.My.Settings.Reset()
+        Pty = New PtyPair(WorkDir)
+        Practice2.My.Settings.decoderType = DecoderType.ICTag
+        Practice2.My.Settings.comPortName = Pty.A
+    End Sub
+
+    Protected Sub Start()
+        Main = New FormMain()
+        Main.Show()
+    End Sub
+
+    Public Overrides Sub Dispose()
+        If Main IsNot Nothing AndAlso Not Main.IsDisposed Then Main.Close()
+        Pty.Dispose()
+        MyBase.Dispose()
+    End Sub
+
+    Private Function Query(pSql As String) As DataTable
+        Dim dt As New DataTable
+        Using con As New System.Data.SQLite.SQLiteConnection("Data Source=lap2.db;Password=YOUR_DB_PASSWORD;Read Only=True")
+            con.Open()
+            Using da As New System.Data.SQLite.SQLiteDataAdapter(pSql, con)
+                da.Fill(dt)
+            End Using
+        End Using
+        Return dt
+    End Function
+
+    Private Sub Pass(pTP As String, pTime As Long)
+        FormMain.mDecoder.SetPassData(Today.AddMilliseconds(pTime).ToString("yyyy-MM-dd HH:mm:ss.fff"), pTP, pTime, 10, 100, 0, 0, 0, 0, "H0")
+    End Sub
+
+    <Fact>
+    Public Sub P1_StartMakesTheDatabasesShowsTheTrialAndStopClosesSessions()
+        Start()
+        Assert.True(File.Exists("lap2.db"))
+        Assert.True(File.Exists("noise.db"))
+        Assert.StartsWith("License: Free 180-Day Trial", Main.LabelLicense.Text)
+        Assert.True(FormMain.mDecoder.DecoderConnected)
+        Pty.Write("E200001")
+        Assert.True(WaitFor(Function() Main.ListBoxPass.Items.Count = 1))
+        Assert.Equal("1", Query("select run_flg from session_h").Rows(0)(0).ToString)
+        Main.Close()
+        Assert.Equal("0", Query("select run_flg from session_h").Rows(0)(0).ToString)
+        Assert.False(FormMain.mDecoder.DecoderConnected)
+    End Sub
+
+    <Fact>
+    Public Sub P1_TrialDatesAndExpiry()
+        Start()
+        Dim license As New CLicense(CLicense.AppCodeType.Practice)
+        Dim first As Date = Date.ParseExact(license.GetRegValueID(), "yyyyMMdd", Nothing)
+        Assert.True(license.ChkExpireDate())
+        Assert.Equal(first.AddDays(180).ToString("yyyyMMdd"), license.ExpireDate)
+        Assert.True(license.ChkPCDate())
+        FormMain.mDecoder.mDB_PassData.SetParam("ExpireDate", Today.AddDays(-1).ToString("yyyyMMdd"))
+        Assert.False(license.ChkExpireDate())
+        ' A last use after today means the clock was set back.
+        license.SetRegValue("LastUse", Today.AddDays(1).ToString("yyyyMMdd"))
+        Assert.False(license.ChkPCDate())
+        license.SetRegValue("LastUse", Today.ToString("yyyyMMdd"))
+        Assert.True(license.ChkSID())
+        FormMain.mDecoder.mDB_PassData.SetParam("SID", "S-1-5-21-1-2-3")
+        Assert.False(license.ChkSID())
+    End Sub
+
+    <Fact>
+    Public Sub P3_LapScoringBestContAverageAndErrorLaps()
+        Practice2.My.Settings.lapMin = 10
+        Start()
+        ' Opening crossing, then 31, 30, 5 (error), 32, 29 seconds.
+        Dim t As Long = 36000000
+        Pass("7", t)
+        For Each lapTime As Integer In {31000, 30000, 5000, 32000, 29000}
+            t += lapTime
+            Pass("7", t)
+        Next
+        Dim h As DataRow = Query("select * from session_h").Rows(0)
+        ' laps counts the clean laps.
+        Assert.Equal(4L, h("laps"))
+        Assert.Equal(29000L, h("best_lap"))
+        Assert.Equal(5L, h("best_lap_at"))
+        ' Windows holding the error lap lose; 2-lap best is (32+29)/2.
+        Assert.Equal(30500L, h("cont2_best_lap"))
+        Assert.Equal(127000L / 4, CLng(h("ave_lap")))
+        Assert.Equal(1L, Query("select count(*) from session_d where error_flg=1").Rows(0)(0))
+        Dim colors As New List(Of Color)
+        For Each m As MarqueeData In FormMain.mDecoder.MarqueeQ
+            colors.Add(m.color)
+        Next
+        Assert.Contains(Color.Red, colors)
+        Assert.Contains(Color.Yellow, colors)
+        Assert.Contains(Color.LimeGreen, colors)
+
+        ' A gap over lapMax opens a new session; the timeout check closes an open one.
+        Pass("7", t + 61000)
+        Assert.Equal(2L, Query("select count(*) from session_h").Rows(0)(0))
+        Assert.Equal(1, FormMain.mDecoder.ChkTimeOutAll(t + 61000 + 61000))
+        Assert.Equal(0L, Query("select sum(run_flg) from session_h").Rows(0)(0))
+    End Sub
+
+    <Fact>
+    Public Sub P7_MainListSessionsAndLapsOnScreen()
+        Start()
+        FormMain.mDecoder.mDB_PassData.SaveTPInfo("8", "Hidden", "", "", "GT", "", 1)
+        Pass("7", 36000000) : Pass("7", 36030000)
+        Pass("8", 36000000) : Pass("8", 36031000)
+        Assert.True(WaitFor(Function() Main.DataGridViewMain.Rows.Count = 2))
+        Main.Close()
+        Practice2.My.Settings.secretMode = True
+        Start()
+        Assert.Equal(1, Main.DataGridViewMain.Rows.Count)
+        Assert.Equal("7", Main.DataGridViewMain.Rows(0).Cells("TPNum").Value.ToString)
+        Main.DataGridViewMain.Rows(0).Cells(0).Selected = True
+        GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Main.DataGridViewMain, New Object() {New DataGridViewCellEventArgs(0, 0)})
+        Assert.Equal(1, Main.DataGridViewSessions.Rows.Count)
+        GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Main.DataGridViewSessions, New Object() {New DataGridViewCellEventArgs(0, 0)})
+        Assert.Equal(2, Main.DataGridViewLaps.Rows.Count)
+        Assert.Equal(30.0, CDbl(Main.DataGridViewLaps.Rows(1).Cells("LapTime").Value))
+    End Sub
+
+    <Fact>
+    Public Sub P8_VoidAndRestoreALapRecalculatesTheSession()
+        Start()
+        Pass("7", 36000000) : Pass("7", 36030000) : Pass("7", 36059000)
+        Dim id As String = Query("select session_id from session_h").Rows(0)(0).ToString
+        Using f As New FormLap
+            f.SetLap(id, "2")
+            Assert.Equal("Void this lap?", f.LabelMessage.Text)
+            f.Show()
+            f.ButtonOK.PerformClick()
+        End Using
+        Assert.Equal(30000L, Query("select best_lap from session_h").Rows(0)(0))
+        Using f As New FormLap
+            f.SetLap(id, "2")
+            Assert.Equal("Restore this lap?", f.LabelMessage.Text)
+            f.Show()
+            f.ButtonOK.PerformClick()
+        End Using
+        Assert.Equal(29000L, Query("select best_lap from session_h").Rows(0)(0))
+    End Sub
+
+    <Fact>
+    Public Sub P9_DriverRegisterAndImport()
+        Start()
+        Pass("7", 36000000)
+        Using f As New FormTP
+            f.SetTPNum("7")
+            f.Show()
+            Assert.False(f.CheckBoxSecret.Enabled)
+            f.TextBoxDriverName.Text = "Dana"
+            f.TextBoxClass.Text = "GT"
+            f.CheckBoxSecret.Checked = True
+            f.ButtonOK.PerformClick()
+        End Using
+        Dim row As DataRow = Query("select * from m_tp where tp_no='7'").Rows(0)
+        Assert.Equal("Dana", row("driver_name"))
+        Assert.Equal(0L, row("data_hide"))
+
+        File.WriteAllText("drivers.txt", "7" & vbTab & "F1" & vbTab & "Dana" & vbCrLf & "9" & vbTab & "GT" & vbTab & "Eve" & vbTab & "E" & vbTab & "Team" & vbTab & "eve@example.com" & vbCrLf)
+        Assert.True(New TPInfo().Import("drivers.txt"))
+        Assert.Equal("F1", Query("select class from m_tp where tp_no='7'").Rows(0)(0))
+        Assert.Equal("eve@example.com", Query("select mail_add from m_tp where tp_no='9'").Rows(0)(0))
+        Using list As New FormDriverList
+            list.UpdateList()
+            Assert.Equal(2, list.DataGridView1.Rows.Count)
+        End Using
+    End Sub
+End Class
