@@ -1,0 +1,122 @@
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports Practice2
+Imports Xunit
+
+''' <summary>
+''' Each decoder started from Practice2's own start against the decoder stand-in.
+''' </summary>
+Public Class DecoderTests
+    Inherits TempDirTest
+
+    Private Pty As PtyPair
+    Private Device As DecoderDevice
+    Private Main As FormMain
+
+    Public Sub New()
+        Practice2.My.Settings.Reset()
+        Practice2.My.Settings.lapMin = 0
+        Pty = New PtyPair(WorkDir)
+        Practice2.My.Settings.comPortName = Pty.A
+    End Sub
+
+    Public Overrides Sub Dispose()
+        If Main IsNot Nothing AndAlso Not Main.IsDisposed Then Main.Close()
+        If Device IsNot Nothing Then Device.Dispose()
+        Pty.Dispose()
+        MyBase.Dispose()
+    End Sub
+
+    Private Sub Start()
+        Main = New FormMain()
+        Main.Show()
+    End Sub
+
+    Private Function Scalar(pSql As String) As Object
+        Using con As New System.Data.SQLite.SQLiteConnection("Data Source=lap2.db;Password=YOUR_DB_PASSWORD;Read Only=True")
+            con.Open()
+            Using cmd As New System.Data.SQLite.SQLiteCommand(pSql, con)
+                Return cmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Two passings 1.5 s apart make one lap of about 1.5 s on the decoder's clock.
+    ''' </summary>
+    Private Sub TwoPassings()
+        Device.Send("123 5 80")
+        WaitFor(Function() False, 1)
+        Device.Send("123 6 90")
+        Assert.True(WaitFor(Function() Main.ListBoxPass.Items.Count = 2))
+        Dim lapTime As Long = CLng(Scalar("select lap_time from session_d where lap=1"))
+        Assert.InRange(lapTime, 900, 3000)
+    End Sub
+
+    <Fact>
+    Public Sub P3_SerialMylapsWithRc2Handshake()
+        Practice2.My.Settings.decoderType = DecoderType.Mylaps
+        Practice2.My.Settings.rc2Mode = True
+        Device = New DecoderDevice("serial", Pty.B)
+        Start()
+        Assert.True(WaitFor(Function() FormMain.mDecoder.DecoderConnected, 8))
+        Assert.True(WaitFor(Function() FormMain.mDecoder.NoiseStatStr.Contains("Last:20"), 3))
+        TwoPassings()
+        Assert.Equal(80L, Scalar("select strength from session_d where lap=0"))
+    End Sub
+
+    <Fact>
+    Public Sub P4_MylapsLanClosesSessionsOnTheDecodersTime()
+        Dim probe As New TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
+        probe.Stop()
+        Practice2.My.Settings.decoderType = DecoderType.MylapsLAN
+        Practice2.My.Settings.decoderIPAddress = "127.0.0.1"
+        Practice2.My.Settings.decoderPort = port
+        Practice2.My.Settings.lapMax = 2
+        Device = New DecoderDevice("tcp", port.ToString)
+        Start()
+        Assert.Equal("127.0.0.1", FormMain.mDecoder.ConnectedIPAddress)
+        TwoPassings()
+        ' GETTIME every 5 s; the reply past lapMax closes the session.
+        Assert.True(WaitFor(Function() CLng(Scalar("select run_flg from session_h")) = 0, 15))
+    End Sub
+
+    <Fact>
+    Public Sub P5_ICTagRepeatedReadsAreOneCrossing()
+        Practice2.My.Settings.decoderType = DecoderType.ICTag
+        Start()
+        Pty.Write("E2001")
+        Pty.Write("E2001")
+        Assert.True(WaitFor(Function() Main.ListBoxPass.Items.Count = 1))
+        WaitFor(Function() False, 2)
+        Assert.Equal(1, Main.ListBoxPass.Items.Count)
+        WaitFor(Function() False, 2)
+        Pty.Write("E2001")
+        Assert.True(WaitFor(Function() Main.ListBoxPass.Items.Count = 2))
+        Assert.InRange(CLng(Scalar("select lap_time from session_d where lap=1")), 3000, 6000)
+    End Sub
+
+    <Fact>
+    Public Sub P6_WatchdogAndNoise()
+        Practice2.My.Settings.decoderType = DecoderType.Mylaps
+        Device = New DecoderDevice("serial", Pty.B)
+        Start()
+        Device.Send("noise 35")
+        Assert.True(WaitFor(Function() Main.LabelDecoder.Text.Contains("connected") AndAlso Main.LabelDecoder.Text.Contains("Last:35"), 10))
+        Assert.StartsWith("Decoder: connected", Main.LabelDecoder.Text)
+        Device.Dispose()
+        Device = Nothing
+        Assert.True(WaitFor(Function() Not FormMain.mDecoder.DecoderConnected, 20))
+
+        ' Every 12 readings add one row to noise.db.
+        Dim noise As New CNoiseData
+        For i As Integer = 1 To 12
+            noise.SetData(i)
+        Next
+        Dim rows As DataTable = FormMain.mMain.SelectNoiseData(Today.ToString("yyyy-MM-dd"))
+        Assert.Equal(1, rows.Rows.Count)
+    End Sub
+End Class
