@@ -181,4 +181,64 @@ Public Class PracticeTests
             Assert.Equal(2, list.DataGridView1.Rows.Count)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub P13_BackUpAndDeleteLapAndNoiseData()
+        Start()
+        FormMain.mDecoder.SetPassData("2020-01-01 10:00:00.000", "5", 36000000, 10, 100, 0, 0, 0, 0, "H0")
+        Pass("7", 36000000) : Pass("7", 36030000)
+        FormMain.mDecoder.DeleteLapDataEarlier(1)
+        Assert.Equal(1L, Query("select count(*) from session_h").Rows(0)(0))
+        FormMain.mDecoder.DBBackupLapData()
+        FormMain.mDecoder.DBDeleteAllLapData()
+        Assert.Equal(0L, Query("select count(*) from session_h").Rows(0)(0))
+        Assert.Equal(0L, Query("select count(*) from session_d").Rows(0)(0))
+        Assert.Equal(2, Directory.GetFiles(".", "lap2*.db").Length)
+        FormMain.mDecoder.mNoise.SetData(20)
+        FormMain.mDecoder.mNoise.Shutdown()
+        FormMain.mDecoder.DBBackupNoiseData()
+        Assert.Equal(2, Directory.GetFiles(".", "noise*.db").Length)
+        FormMain.mDecoder.DBDeleteAllNoiseData()
+        Assert.Equal(0, FormMain.mMain.SelectNoiseData(Today.ToString("yyyy-MM-dd")).Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub P14_ReportCalls()
+        Start()
+        FormMain.mDecoder.mDB_PassData.SaveTPInfo("7", "Dana", "", "", "GT", "", 0)
+        Pass("7", 36000000) : Pass("7", 36030000) : Pass("7", 36058000)
+        FormMain.mDecoder.mNoise.SetData(20)
+        FormMain.mDecoder.mNoise.Shutdown()
+        Dim since As String = Date.Today.ToString("yyyy-MM-dd")
+        Dim day As String = since
+        Assert.Equal("GT", FormMain.mMain.SelectClassCounts(since, "", True).Rows(0)(0))
+        Assert.Equal(1, FormMain.mMain.SelectSessionDates(7).Rows.Count)
+        Assert.Equal(28.0, CDbl(FormMain.mMain.SelectBestList("", day, "GT", False).Rows(0)("BestLap")))
+        Assert.Equal(1, FormMain.mMain.SelectDriverHistory("7", since, "").Rows.Count)
+        Assert.Equal(3, FormMain.mMain.SelectSignalStrength(day).Rows.Count)
+        Assert.Equal(1, FormMain.mMain.SelectNoiseData(day).Rows.Count)
+        Assert.Equal(1, FormMain.mMain.SelectNoiseDates(7).Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub P15_SoundsAreAskedForAndStartOrderQueuePlaysOut()
+        Start()
+        Dim sound As CMTSound = FormMain.mDecoder.mMTSound
+        sound.PlayPassSound()
+        sound.SetTimeSoundQ("31.234")
+        sound.PlayStartSound()
+        sound.PlayBeepSound()
+        sound.PlayTrackOpen()
+        sound.PlayStartHorn()
+        sound.PlayStartHorn2()
+        sound.PlayStartHorn3()
+        sound.PlayStartHorn3Countdown()
+        sound.PlayTimeUp()
+        sound.SayMinToGo("3")
+        sound.SetStartOrderSoundQ("3")
+        sound.SetStartOrderSoundQ("1")
+        Assert.True(sound.Mute)
+        sound.PlayStartOrderSound()
+        Assert.True(WaitFor(Function() Not sound.Mute, 20))
+    End Sub
 End Class

@@ -241,14 +241,15 @@ Public Class CNoiseData
         Using cmd As SQLiteCommand = Me.Connection.CreateCommand()
             cmd.CommandText = "delete from noise_data"
             cmd.ExecuteNonQuery()
-            cmd.Dispose()
-
-            cmd.CommandText = "VACUUM"
-            cmd.ExecuteNonQuery()
-            cmd.Dispose()
         End Using
 
         Me.TrCommit()
+
+        ' VACUUM cannot run inside a transaction, so it follows the commit.
+        Using cmd As SQLiteCommand = Me.Connection.CreateCommand()
+            cmd.CommandText = "VACUUM"
+            cmd.ExecuteNonQuery()
+        End Using
         Me.CloseDB()
     End Sub
 
