@@ -1,6 +1,4 @@
 Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
 Imports Practice2
 Imports Xunit
 
@@ -68,10 +66,7 @@ Public Class DecoderTests
 
     <Fact>
     Public Sub P4_MylapsLanClosesSessionsOnTheDecodersTime()
-        Dim probe As New TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
-        probe.Stop()
+        Dim port As Integer = StandInProcess.FreePort()
         Practice2.My.Settings.decoderType = DecoderType.MylapsLAN
         Practice2.My.Settings.decoderIPAddress = "127.0.0.1"
         Practice2.My.Settings.decoderPort = port

@@ -86,30 +86,48 @@ Public Class PtyPair
 End Class
 
 ''' <summary>
-''' The decoder stand-in program, fed passings on its standard input.
+''' A stand-in program from stubs/, run under Mono; pWaitLine waits for its "listening" line.
 ''' </summary>
-Public Class DecoderDevice
+Public Class StandInProcess
     Implements IDisposable
-    Private ReadOnly Device As Process
+    Private ReadOnly Proc As Process
 
-    Public Sub New(ParamArray pArgs As String())
-        Dim info As New ProcessStartInfo("mono", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DecoderStandIn.exe") & " " & String.Join(" ", pArgs))
+    Public Sub New(pExe As String, pWaitLine As Boolean, ParamArray pArgs As String())
+        Dim info As New ProcessStartInfo("mono", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, pExe) & " " & String.Join(" ", pArgs))
         info.UseShellExecute = False
         info.RedirectStandardInput = True
         info.RedirectStandardOutput = True
-        Device = Process.Start(info)
-        If pArgs(0) = "tcp" Then Device.StandardOutput.ReadLine()
+        Proc = Process.Start(info)
+        If pWaitLine Then Proc.StandardOutput.ReadLine()
     End Sub
 
     Public Sub Send(pLine As String)
-        Device.StandardInput.WriteLine(pLine)
-        Device.StandardInput.Flush()
+        Proc.StandardInput.WriteLine(pLine)
+        Proc.StandardInput.Flush()
     End Sub
+
+    Public Shared Function FreePort() As Integer
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        FreePort = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+        probe.Stop()
+    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Try
-            Device.Kill()
+            Proc.Kill()
         Catch
         End Try
+    End Sub
+End Class
+
+''' <summary>
+''' The decoder stand-in program, fed passings on its standard input.
+''' </summary>
+Public Class DecoderDevice
+    Inherits StandInProcess
+
+    Public Sub New(ParamArray pArgs As String())
+        MyBase.New("DecoderStandIn.exe", pArgs(0) = "tcp", pArgs)
     End Sub
 End Class
