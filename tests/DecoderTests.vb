@@ -114,4 +114,25 @@ Public Class DecoderTests
         Dim rows As DataTable = FormMain.mMain.SelectNoiseData(Today.ToString("yyyy-MM-dd"))
         Assert.Equal(1, rows.Rows.Count)
     End Sub
+
+    <Fact>
+    Public Sub P3_Rc2HandshakeFailureReplyAndTimeOut()
+        Practice2.My.Settings.decoderType = DecoderType.Mylaps
+        Practice2.My.Settings.rc2Mode = True
+        Dim decoder As CDecoder_Base = CreateDecoder(DecoderType.Mylaps, CDecoder_Base.AppModeType.amPractice)
+        ' Nothing answers: the first read times out.
+        Assert.False(decoder.SerialConnect(Pty.A))
+        Assert.Contains("AMB RC2 decoder not connect", Dialogs.Single())
+        Dialogs.Clear()
+        Device = New DecoderDevice("serial", Pty.B)
+        Device.Send("fail")
+        WaitFor(Function() False, 1)
+        Assert.False(decoder.SerialConnect(Pty.A))
+        Assert.Contains("decoder not connect 00", Dialogs.Single())
+        Dialogs.Clear()
+        ' The port was closed again, so a later connect can open it.
+        Assert.False(decoder.SerialConnect(Path.Combine(WorkDir, "missing")))
+        Assert.Contains("Comポートが見つかりません", Dialogs.Single())
+        Dialogs.Clear()
+    End Sub
 End Class

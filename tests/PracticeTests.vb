@@ -122,6 +122,9 @@ Public Class PracticeTests
         Pass("8", 36000000) : Pass("8", 36031000)
         Assert.True(WaitFor(Function() Main.DataGridViewMain.Rows.Count = 2))
         Main.Close()
+        ' The closed program's reader of driver 8 keeps the file locked until it is collected.
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
         Practice2.My.Settings.secretMode = True
         Start()
         Assert.Equal(1, Main.DataGridViewMain.Rows.Count)
@@ -240,5 +243,24 @@ Public Class PracticeTests
         Assert.True(sound.Mute)
         sound.PlayStartOrderSound()
         Assert.True(WaitFor(Function() Not sound.Mute, 20))
+    End Sub
+
+    <Fact>
+    Public Sub P16_RestartedInstanceWaitsForThePreviousOne()
+        Dim previous As System.Diagnostics.Process = System.Diagnostics.Process.Start("sleep", "3")
+        Dim exe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Practice2.exe")
+        Dim info As New ProcessStartInfo("mono", """" & exe & """ /restart:" & previous.Id.ToString)
+        info.UseShellExecute = False
+        info.WorkingDirectory = WorkDir
+        Using restarted As System.Diagnostics.Process = System.Diagnostics.Process.Start(info)
+            Try
+                Threading.Thread.Sleep(1500)
+                Assert.False(File.Exists("lap2.db"))
+                Assert.True(WaitFor(Function() File.Exists("lap2.db"), 20))
+                Assert.True(previous.HasExited)
+            Finally
+                restarted.Kill()
+            End Try
+        End Using
     End Sub
 End Class

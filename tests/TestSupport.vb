@@ -13,6 +13,12 @@ Public MustInherit Class TempDirTest
 
     Protected ReadOnly WorkDir As String
     Private ReadOnly OldDir As String
+    ''' <summary>
+    ''' Message boxes and input boxes that came up during the test; they are closed so that the
+    ''' test fails rather than waits.
+    ''' </summary>
+    Protected ReadOnly Dialogs As New List(Of String)
+    Private WithEvents DialogTimer As New Timer With {.Interval = 500, .Enabled = True}
 
     Protected Sub New()
         OldDir = Directory.GetCurrentDirectory()
@@ -21,12 +27,26 @@ Public MustInherit Class TempDirTest
         Directory.SetCurrentDirectory(WorkDir)
     End Sub
 
+    Private Sub DialogTimer_Tick(sender As Object, e As EventArgs) Handles DialogTimer.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            Dim owner As String = f.GetType().Assembly.GetName().Name
+            If owner <> "Practice2" AndAlso owner <> "TimingBoardHD" Then
+                ' The message box draws its text itself, so its text fields are read.
+                Dim texts = f.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) CStr(fi.GetValue(f)))
+                Dialogs.Add(f.Text & ": " & String.Join(" ", texts))
+                f.Close()
+            End If
+        Next
+    End Sub
+
     Public Overridable Sub Dispose() Implements IDisposable.Dispose
+        DialogTimer.Dispose()
         Directory.SetCurrentDirectory(OldDir)
         Try
             Directory.Delete(WorkDir, True)
         Catch
         End Try
+        Assert.Empty(Dialogs)
     End Sub
 
     ''' <summary>
