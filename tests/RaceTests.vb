@@ -30,6 +30,7 @@ Public Class RaceTests
 
     Public Overrides Sub Dispose()
         Decoder.RaceStop()
+        Decoder.SerialClose()
         Decoder.DBClose()
         MyBase.Dispose()
     End Sub
@@ -110,6 +111,12 @@ Public Class RaceTests
         Assert.Equal("Anna", Decoder.mDB_UI_ReadOnly.SuggestDrivers(tp, "", "", "").Rows(0)("driver_name"))
         Decoder.mDB_PassData.InsertSuggestHide(tp, "Anna", "", "")
         Assert.Empty(Decoder.mDB_UI_ReadOnly.SuggestDrivers(tp, "", "", "").Rows)
+        ' Renumbered: the order column sets the order.
+        Dim ben As Integer = CInt(Ev.SelectEntriesTable(1).Select("tp_no = '201'")(0)("id"))
+        Ev.UpdateEntryOrderBatch(CDecoder_Base.RoundCdType.rcCP, New List(Of Integer) From {ben, id}, New List(Of Integer) From {1, 2})
+        Dim ordered As New DataTable
+        Ev.FillEntriesByOrderColumn(ordered, 1, CDecoder_Base.RoundCdType.rcCP)
+        Assert.Equal(ben, CInt(ordered.Rows(0)("id")))
         Decoder.mDB_PassData.DeleteEntry(id)
         Assert.Single(Ev.SelectEntriesTable(1).Rows)
     End Sub
@@ -186,5 +193,41 @@ Public Class RaceTests
         Decoder.mDB_PassData.UpsertScheduleConf(Ev.EventID, 3, "fp")
         Assert.Equal("GT CP1", Decoder.mDB_UI_ReadOnly.SelectSchedule(Ev.EventID).Rows(0)("disp_name"))
         Assert.Equal(3L, Decoder.mDB_UI_ReadOnly.SelectScheduleConf(Ev.EventID).Rows(0)("interchange_min"))
+    End Sub
+
+    <Fact>
+    Public Sub R4_FlagStartLapRaceAndTPCheckOnTheDecoder()
+        Using pty As New PtyPair(WorkDir), device As New DecoderDevice("serial", pty.B)
+            Assert.True(Decoder.SerialConnect(pty.A))
+            Dim f1 As CRaceClass = Ev.ClassList(1)
+            f1.CPStartType = CDecoder_Base.StartModeType.smFlag
+            Decoder.mDB_PassData.UpdateClass(f1)
+            Ev.ReLoad()
+            Entry(2, "21", "Cid", "Heat 1", 1)
+            Entry(2, "22", "Dee", "Heat 1", 2)
+            Ev.RaceIdentifySetFromCombo(0, 1, 0)
+            Assert.Equal(CDecoder_Base.StartModeType.smFlag, Ev.CurrentStartMode)
+            Decoder.RaceStart(Ev)
+            ' The flag falls when the decoder's time reply arrives.
+            WaitFor(Function() Decoder.StartTime <> Date.MinValue, 5)
+            For Each tp As String In {"21", "22", "21", "22", "21"}
+                device.Send(tp)
+                Threading.Thread.Sleep(300)
+            Next
+            Assert.True(WaitFor(Function() Decoder.RaceStatus = CDecoder_Base.RaceStatusType.rsFinish, 5))
+            ' Once the leader has finished, the next car finishes at its next crossing.
+            device.Send("22")
+            Dim board As New DataTable
+            Assert.True(WaitFor(Function()
+                                    Decoder.mDB_UI_ReadOnly.FillTimingBoardMain(board, Ev.EventID, 2, 0, 1, "Heat 1", 3, 4)
+                                    Return board.Rows.Count = 2 AndAlso CLng(board.Rows(1)("Laps")) = 3
+                                End Function, 5))
+            Assert.Equal(3L, board.Rows(0)("Laps"))
+
+            Decoder.RaceTPChk()
+            device.Send("23")
+            Assert.True(WaitFor(Function() Decoder.TPCheckQ.Count = 1, 5))
+            Assert.Equal("23", Decoder.TPCheckQ.Peek().TransponderNumber)
+        End Using
     End Sub
 End Class
