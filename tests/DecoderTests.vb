@@ -31,15 +31,6 @@ Public Class DecoderTests
         Main.Show()
     End Sub
 
-    Private Function Scalar(pSql As String) As Object
-        Using con As New System.Data.SQLite.SQLiteConnection("Data Source=lap2.db;Password=YOUR_DB_PASSWORD;Read Only=True")
-            con.Open()
-            Using cmd As New System.Data.SQLite.SQLiteCommand(pSql, con)
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
-    End Function
-
     ''' <summary>
     ''' Two passings 1.5 s apart make one lap of about 1.5 s on the decoder's clock.
     ''' </summary>
@@ -48,7 +39,7 @@ Public Class DecoderTests
         WaitFor(Function() False, 1)
         Device.Send("123 6 90")
         Assert.True(WaitFor(Function() Main.ListBoxPass.Items.Count = 2))
-        Dim lapTime As Long = CLng(Scalar("select lap_time from session_d where lap=1"))
+        Dim lapTime As Long = CLng(Query("select lap_time from session_d where lap=1").Rows(0)(0))
         Assert.InRange(lapTime, 900, 3000)
     End Sub
 
@@ -61,7 +52,7 @@ Public Class DecoderTests
         Assert.True(WaitFor(Function() FormMain.mDecoder.DecoderConnected, 8))
         Assert.True(WaitFor(Function() FormMain.mDecoder.NoiseStatStr.Contains("Last:20"), 3))
         TwoPassings()
-        Assert.Equal(80L, Scalar("select strength from session_d where lap=0"))
+        Assert.Equal(80L, Query("select strength from session_d where lap=0").Rows(0)(0))
     End Sub
 
     <Fact>
@@ -76,7 +67,7 @@ Public Class DecoderTests
         Assert.Equal("127.0.0.1", FormMain.mDecoder.ConnectedIPAddress)
         TwoPassings()
         ' GETTIME every 5 s; the reply past lapMax closes the session.
-        Assert.True(WaitFor(Function() CLng(Scalar("select run_flg from session_h")) = 0, 15))
+        Assert.True(WaitFor(Function() CLng(Query("select run_flg from session_h").Rows(0)(0)) = 0, 15))
     End Sub
 
     <Fact>
@@ -91,7 +82,7 @@ Public Class DecoderTests
         WaitFor(Function() False, 2)
         Pty.Write("E2001")
         Assert.True(WaitFor(Function() Main.ListBoxPass.Items.Count = 2))
-        Assert.InRange(CLng(Scalar("select lap_time from session_d where lap=1")), 3000, 6000)
+        Assert.InRange(CLng(Query("select lap_time from session_d where lap=1").Rows(0)(0)), 3000, 6000)
     End Sub
 
     <Fact>

@@ -30,17 +30,6 @@ Public Class PracticeTests
         MyBase.Dispose()
     End Sub
 
-    Private Function Query(pSql As String) As DataTable
-        Dim dt As New DataTable
-        Using con As New System.Data.SQLite.SQLiteConnection("Data Source=lap2.db;Password=YOUR_DB_PASSWORD;Read Only=True")
-            con.Open()
-            Using da As New System.Data.SQLite.SQLiteDataAdapter(pSql, con)
-                da.Fill(dt)
-            End Using
-        End Using
-        Return dt
-    End Function
-
     Private Sub Pass(pTP As String, pTime As Long)
         FormMain.mDecoder.SetPassData(Today.AddMilliseconds(pTime).ToString("yyyy-MM-dd HH:mm:ss.fff"), pTP, pTime, 10, 100, 0, 0, 0, 0, "H0")
     End Sub
@@ -130,9 +119,9 @@ Public Class PracticeTests
         Assert.Equal(1, Main.DataGridViewMain.Rows.Count)
         Assert.Equal("7", Main.DataGridViewMain.Rows(0).Cells("TPNum").Value.ToString)
         Main.DataGridViewMain.Rows(0).Cells(0).Selected = True
-        GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Main.DataGridViewMain, New Object() {New DataGridViewCellEventArgs(0, 0)})
+        CellClick(Main.DataGridViewMain)
         Assert.Equal(1, Main.DataGridViewSessions.Rows.Count)
-        GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Main.DataGridViewSessions, New Object() {New DataGridViewCellEventArgs(0, 0)})
+        CellClick(Main.DataGridViewSessions)
         Assert.Equal(2, Main.DataGridViewLaps.Rows.Count)
         Assert.Equal(30.0, CDbl(Main.DataGridViewLaps.Rows(1).Cells("LapTime").Value))
     End Sub

@@ -69,6 +69,27 @@ Public MustInherit Class TempDirTest
         GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(pControl, New Object() {EventArgs.Empty})
     End Sub
 
+    ''' <summary>
+    ''' Raises a grid's CellClick for its first cell, as a mouse click on it does.
+    ''' </summary>
+    Public Shared Sub CellClick(pGrid As DataGridView)
+        GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(pGrid, New Object() {New DataGridViewCellEventArgs(0, 0)})
+    End Sub
+
+    ''' <summary>
+    ''' Reads lap2.db of the working directory on a connection of its own.
+    ''' </summary>
+    Public Shared Function Query(pSql As String) As DataTable
+        Dim dt As New DataTable
+        Using con As New System.Data.SQLite.SQLiteConnection("Data Source=lap2.db;Password=YOUR_DB_PASSWORD;Read Only=True")
+            con.Open()
+            Using da As New System.Data.SQLite.SQLiteDataAdapter(pSql, con)
+                da.Fill(dt)
+            End Using
+        End Using
+        Return dt
+    End Function
+
     Public Shared Function PrivateField(pObject As Object, pName As String) As Object
         Return pObject.GetType().GetField(pName, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(pObject)
     End Function
