@@ -13,7 +13,7 @@ Public Class DecoderTests
     Private Main As FormMain
 
     Public Sub New()
-        Practice2.My.Settings.Reset()
+        ResetSettings()
         Practice2.My.Settings.lapMin = 0
         Pty = New PtyPair(WorkDir)
         Practice2.My.Settings.comPortName = Pty.A
@@ -50,7 +50,7 @@ Public Class DecoderTests
         Device = New DecoderDevice("serial", Pty.B)
         Start()
         Assert.True(WaitFor(Function() FormMain.mDecoder.DecoderConnected, 8))
-        Assert.True(WaitFor(Function() FormMain.mDecoder.NoiseStatStr.Contains("Last:20"), 3))
+        Assert.True(WaitFor(Function() ("" & FormMain.mDecoder.NoiseStatStr).Contains("Last:20"), 8))
         TwoPassings()
         Assert.Equal(80L, Query("select strength from session_d where lap=0").Rows(0)(0))
     End Sub
@@ -111,15 +111,17 @@ Public Class DecoderTests
         Practice2.My.Settings.decoderType = DecoderType.Mylaps
         Practice2.My.Settings.rc2Mode = True
         Dim decoder As CDecoder_Base = CreateDecoder(DecoderType.Mylaps, CDecoder_Base.AppModeType.amPractice)
-        ' Nothing answers: the first read times out.
-        Assert.False(decoder.SerialConnect(Pty.A))
-        Assert.Contains("AMB RC2 decoder not connect", Dialogs.Single())
-        Dialogs.Clear()
         Device = New DecoderDevice("serial", Pty.B)
         Device.Send("fail")
-        WaitFor(Function() False, 1)
+        Assert.Equal("failing", Device.ReadLine())
         Assert.False(decoder.SerialConnect(Pty.A))
         Assert.Contains("decoder not connect 00", Dialogs.Single())
+        Dialogs.Clear()
+        ' Nothing answers: the first read times out.
+        Device.Dispose()
+        Device = Nothing
+        Assert.False(decoder.SerialConnect(Pty.A))
+        Assert.Contains("AMB RC2 decoder not connect", Dialogs.Single())
         Dialogs.Clear()
         ' The port was closed again, so a later connect can open it.
         Assert.False(decoder.SerialConnect(Path.Combine(WorkDir, "missing")))

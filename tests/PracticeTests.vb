@@ -13,7 +13,7 @@ Public Class PracticeTests
     Protected Main As FormMain
 
     Public Sub New()
-        Practice2.My.Settings.Reset()
+        ResetSettings()
         Pty = New PtyPair(WorkDir)
         Practice2.My.Settings.decoderType = DecoderType.ICTag
         Practice2.My.Settings.comPortName = Pty.A

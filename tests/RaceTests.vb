@@ -12,7 +12,7 @@ Public Class RaceTests
     Private ReadOnly Ev As New CEvent
 
     Public Sub New()
-        Practice2.My.Settings.Reset()
+        ResetSettings()
         Practice2.My.Settings.lapMin = 0
         Decoder = CreateDecoder(DecoderType.Mylaps, CDecoder_Base.AppModeType.amRace)
         FormMain.mDecoder = Decoder

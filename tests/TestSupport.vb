@@ -90,6 +90,16 @@ Public MustInherit Class TempDirTest
         Return dt
     End Function
 
+    ''' <summary>
+    ''' Puts Practice2's settings back to their defaults in memory. Reset would save and reload the
+    ''' settings file, and Mono's settings are not safe while a timer thread of the program reads them.
+    ''' </summary>
+    Public Shared Sub ResetSettings()
+        For Each p As Configuration.SettingsProperty In Practice2.My.Settings.Properties
+            Practice2.My.Settings(p.Name) = New Configuration.SettingsPropertyValue(p).PropertyValue
+        Next
+    End Sub
+
     Public Shared Function PrivateField(pObject As Object, pName As String) As Object
         Return pObject.GetType().GetField(pName, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(pObject)
     End Function
@@ -147,6 +157,10 @@ Public Class StandInProcess
         Proc.StandardInput.Flush()
     End Sub
 
+    Public Function ReadLine() As String
+        Return Proc.StandardOutput.ReadLine()
+    End Function
+
     Public Shared Function FreePort() As Integer
         Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         probe.Start()
@@ -157,6 +171,7 @@ Public Class StandInProcess
     Public Sub Dispose() Implements IDisposable.Dispose
         Try
             Proc.Kill()
+            Proc.WaitForExit()
         Catch
         End Try
     End Sub

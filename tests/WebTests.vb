@@ -14,7 +14,7 @@ Public Class WebTests
     Private ReadOnly Url As String
 
     Public Sub New()
-        Practice2.My.Settings.Reset()
+        ResetSettings()
         Pty = New PtyPair(WorkDir)
         Practice2.My.Settings.decoderType = DecoderType.ICTag
         Practice2.My.Settings.comPortName = Pty.A

@@ -6,8 +6,8 @@
 ' (every 3 seconds) and "$" replies to the requests it reads (RC2 handshake, GETTIME). It keeps its
 ' own clock in milliseconds since midnight. Each line on standard input is a passing,
 ' "transponder [hits] [strength]", or "noise N" to set the noise value of the status records;
-' "fail" makes it answer the next requests with "*". In ictag mode each input line is a tag serial
-' number sent as it is.
+' "fail" makes it answer the next requests with "*" and says "failing" on standard output. In
+' ictag mode each input line is a tag serial number sent as it is.
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
@@ -57,6 +57,8 @@ Module Program
                 Noise = CInt(f(1))
             ElseIf f(0) = "fail" Then
                 Failing = True
+                Console.Out.WriteLine("failing")
+                Console.Out.Flush()
             Else
                 Dim hits As String = If(f.Length > 1, f(1), "10")
                 Dim strength As String = If(f.Length > 2, f(2), "100")
