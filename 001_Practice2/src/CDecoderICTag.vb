@@ -61,31 +61,9 @@ Public Class CDecoderICTag
             Me.SerialClose()
         End If
 
-        With Me.SerialPortDecoder
-            .BaudRate = 9600
-            .Parity = Parity.None
-            .StopBits = StopBits.One
-            .DataBits = 8
-            .Handshake = Handshake.None
-            .NewLine = vbCrLf
-            .PortName = pComPortName
-            .ReadTimeout = 10000
-            .RtsEnable = True
-        End With
-
-        Try
-            SerialPortDecoder.Open()
-        Catch ex As InvalidOperationException
+        If Not OpenSerialPort(Me.SerialPortDecoder, pComPortName) Then
             Return False
-        Catch ex As UnauthorizedAccessException
-            MessageBox.Show("Comポートをほかのアプリケーションが使用中です", "info",
-                MessageBoxButtons.OK, MessageBoxIcon.Information)
-            Return False
-        Catch ex As System.IO.IOException
-            MessageBox.Show("Comポートが見つかりません", "info",
-                MessageBoxButtons.OK, MessageBoxIcon.Information)
-            Return False
-        End Try
+        End If
 
         AddHandler SerialPortDecoder.DataReceived, AddressOf Me.SerialPortDecoder_DataReceived
 

@@ -184,36 +184,9 @@ Public Class CDecoderMylaps
             Me.SerialClose()
         End If
 
-        ' ポート初期化
-        With Me.SerialPortDecoder
-            .BaudRate = 9600
-            .Parity = Parity.None
-            .StopBits = StopBits.One
-            .DataBits = 8          ' Byte size=8
-            .Handshake = Handshake.None
-            ' ReadLine splits on CRLF and WriteLine appends it, and both the handshake and the
-            ' record parser depend on this.
-            .NewLine = vbCrLf
-            .PortName = pComPortName
-            ' This also sets how long each SerialRead in the handshake can block.
-            .ReadTimeout = 10000
-            .RtsEnable = True
-        End With
-
-        Try
-            SerialPortDecoder.Open()
-        Catch ex As InvalidOperationException
-            ' すでにOPENされている場合
+        If Not OpenSerialPort(Me.SerialPortDecoder, pComPortName) Then
             Return False
-        Catch ex As UnauthorizedAccessException
-            MessageBox.Show("Comポートをほかのアプリケーションが使用中です", "info",
-                MessageBoxButtons.OK, MessageBoxIcon.Information)
-            Return False
-        Catch ex As System.IO.IOException
-            MessageBox.Show("Comポートが見つかりません", "info",
-                MessageBoxButtons.OK, MessageBoxIcon.Information)
-            Return False
-        End Try
+        End If
 
         ' The RC2 handshake runs before the DataReceived handler is added, so its own ReadLine
         ' calls see every reply and nothing is pulled into the passing queues.

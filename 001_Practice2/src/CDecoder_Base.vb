@@ -1,5 +1,6 @@
 Imports System.Threading
 Imports System.Collections.Concurrent
+Imports System.IO.Ports
 
 Public Class CDecoder_Base
     Public Enum AppModeType
@@ -189,6 +190,45 @@ Public Class CDecoder_Base
     Protected StatusDataQMylaps As New ConcurrentQueue(Of StatusDataMylaps)
     Protected TimeDataQMylaps As New ConcurrentQueue(Of TimeDataMylaps)
     Protected SendDataQ As New ConcurrentQueue(Of String)
+
+    ''' <summary>
+    ''' Sets up a decoder's serial port and opens it. A port in use or missing is reported in a
+    ''' message box. False when the port did not open.
+    ''' </summary>
+    Protected Shared Function OpenSerialPort(ByVal pPort As SerialPort, ByVal pComPortName As String) As Boolean
+        ' ポート初期化
+        With pPort
+            .BaudRate = 9600
+            .Parity = Parity.None
+            .StopBits = StopBits.One
+            .DataBits = 8          ' Byte size=8
+            .Handshake = Handshake.None
+            ' ReadLine splits on CRLF and WriteLine appends it, and both the handshake and the
+            ' record parser depend on this.
+            .NewLine = vbCrLf
+            .PortName = pComPortName
+            ' This also sets how long each SerialRead in the handshake can block.
+            .ReadTimeout = 10000
+            .RtsEnable = True
+        End With
+
+        Try
+            pPort.Open()
+        Catch ex As InvalidOperationException
+            ' すでにOPENされている場合
+            Return False
+        Catch ex As UnauthorizedAccessException
+            MessageBox.Show("Comポートをほかのアプリケーションが使用中です", "info",
+                MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Return False
+        Catch ex As System.IO.IOException
+            MessageBox.Show("Comポートが見つかりません", "info",
+                MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Return False
+        End Try
+
+        Return True
+    End Function
 
     'デコーダーのRaceStart直後、またはアプリ起動直後に1回呼ばれる
     ' Decoderのバッファに溜まっているデータを取り出して捨てる
