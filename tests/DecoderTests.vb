@@ -6,29 +6,18 @@ Imports Xunit
 ''' Each decoder started from Practice2's own start against the decoder stand-in.
 ''' </summary>
 Public Class DecoderTests
-    Inherits TempDirTest
+    Inherits FormMainTest
 
-    Private Pty As PtyPair
     Private Device As DecoderDevice
-    Private Main As FormMain
 
     Public Sub New()
-        ResetSettings()
         Practice2.My.Settings.lapMin = 0
-        Pty = New PtyPair(WorkDir)
-        Practice2.My.Settings.comPortName = Pty.A
     End Sub
 
     Public Overrides Sub Dispose()
         If Main IsNot Nothing AndAlso Not Main.IsDisposed Then Main.Close()
         If Device IsNot Nothing Then Device.Dispose()
-        Pty.Dispose()
         MyBase.Dispose()
-    End Sub
-
-    Private Sub Start()
-        Main = New FormMain()
-        Main.Show()
     End Sub
 
     ''' <summary>

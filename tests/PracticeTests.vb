@@ -3,36 +3,10 @@ Imports Practice2
 Imports Xunit
 
 ''' <summary>
-''' Practice2 started as the program starts itself (FormMain), with an IC tag reader on a
-''' pseudo-terminal so that no decoder is missing.
+''' Practice2 started as the program starts itself, with an IC tag reader.
 ''' </summary>
 Public Class PracticeTests
-    Inherits TempDirTest
-
-    Protected Pty As PtyPair
-    Protected Main As FormMain
-
-    Public Sub New()
-        ResetSettings()
-        Pty = New PtyPair(WorkDir)
-        Practice2.My.Settings.decoderType = DecoderType.ICTag
-        Practice2.My.Settings.comPortName = Pty.A
-    End Sub
-
-    Protected Sub Start()
-        Main = New FormMain()
-        Main.Show()
-    End Sub
-
-    Public Overrides Sub Dispose()
-        If Main IsNot Nothing AndAlso Not Main.IsDisposed Then Main.Close()
-        Pty.Dispose()
-        MyBase.Dispose()
-    End Sub
-
-    Private Sub Pass(pTP As String, pTime As Long)
-        FormMain.mDecoder.SetPassData(Today.AddMilliseconds(pTime).ToString("yyyy-MM-dd HH:mm:ss.fff"), pTP, pTime, 10, 100, 0, 0, 0, 0, "H0")
-    End Sub
+    Inherits FormMainTest
 
     <Fact>
     Public Sub P1_StartMakesTheDatabasesShowsTheTrialAndStopClosesSessions()

@@ -105,6 +105,41 @@ Public MustInherit Class TempDirTest
     End Function
 End Class
 
+
+''' <summary>
+''' Practice2 started as the program starts itself (FormMain), with its settings at their defaults
+''' and an IC tag reader on a pseudo-terminal, so that no decoder is missing unless a test picks
+''' another.
+''' </summary>
+Public MustInherit Class FormMainTest
+    Inherits TempDirTest
+
+    Protected Pty As PtyPair
+    Protected Main As Practice2.FormMain
+
+    Protected Sub New()
+        ResetSettings()
+        Pty = New PtyPair(WorkDir)
+        Practice2.My.Settings.decoderType = Practice2.DecoderType.ICTag
+        Practice2.My.Settings.comPortName = Pty.A
+    End Sub
+
+    Protected Sub Start()
+        Main = New Practice2.FormMain()
+        Main.Show()
+    End Sub
+
+    Public Overrides Sub Dispose()
+        If Main IsNot Nothing AndAlso Not Main.IsDisposed Then Main.Close()
+        Pty.Dispose()
+        MyBase.Dispose()
+    End Sub
+
+    Protected Sub Pass(pTP As String, pTime As Long)
+        Practice2.FormMain.mDecoder.SetPassData(Today.AddMilliseconds(pTime).ToString("yyyy-MM-dd HH:mm:ss.fff"), pTP, pTime, 10, 100, 0, 0, 0, 0, "H0")
+    End Sub
+End Class
+
 ''' <summary>
 ''' A socat pseudo-terminal pair: the program opens A, the decoder stand-in or the test uses B.
 ''' </summary>

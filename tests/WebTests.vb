@@ -6,18 +6,12 @@ Imports Xunit
 ''' Practice2 pointed at the web service stand-in.
 ''' </summary>
 Public Class WebTests
-    Inherits TempDirTest
+    Inherits FormMainTest
 
-    Private Pty As PtyPair
     Private Web As StandInProcess
-    Private Main As FormMain
     Private ReadOnly Url As String
 
     Public Sub New()
-        ResetSettings()
-        Pty = New PtyPair(WorkDir)
-        Practice2.My.Settings.decoderType = DecoderType.ICTag
-        Practice2.My.Settings.comPortName = Pty.A
         Dim port As Integer = StandInProcess.FreePort()
         Web = New StandInProcess("WebStandIn.exe", True, port.ToString, WorkDir)
         Url = "http://127.0.0.1:" & port.ToString
@@ -27,20 +21,10 @@ Public Class WebTests
         CNetwork.ServerName = Url
     End Sub
 
-    Private Sub Start()
-        Main = New FormMain()
-        Main.Show()
-    End Sub
-
     Public Overrides Sub Dispose()
         If Main IsNot Nothing AndAlso Not Main.IsDisposed Then Main.Close()
         Web.Dispose()
-        Pty.Dispose()
         MyBase.Dispose()
-    End Sub
-
-    Private Sub Pass(pTP As String, pTime As Long)
-        FormMain.mDecoder.SetPassData(Today.AddMilliseconds(pTime).ToString("yyyy-MM-dd HH:mm:ss.fff"), pTP, pTime, 10, 100, 0, 0, 0, 0, "H0")
     End Sub
 
     Private Function Logged(pFile As String) As String
