@@ -124,16 +124,26 @@ Public Class PracticeTests
     <Fact>
     Public Sub P9_DriverRegisterAndImport()
         Start()
+        ' The driver list leaves the default dialog in admin mode; the main window is not in it.
+        Practice2.My.MyProject.Forms.FormTP.mAdminMode = True
         Pass("7", 36000000)
-        Using f As New FormTP
-            f.SetTPNum("7")
-            f.Show()
-            Assert.False(f.CheckBoxSecret.Enabled)
-            f.TextBoxDriverName.Text = "Dana"
-            f.TextBoxClass.Text = "GT"
-            f.CheckBoxSecret.Checked = True
-            f.ButtonOK.PerformClick()
+        Assert.True(WaitFor(Function() Main.DataGridViewMain.Rows.Count = 1))
+        Dim secretEnabled As Boolean = True
+        Using namer As New Timer With {.Interval = 300, .Enabled = True}
+            AddHandler namer.Tick, Sub()
+                                       For Each f As FormTP In Application.OpenForms.OfType(Of FormTP)().ToList()
+                                           namer.Stop()
+                                           secretEnabled = f.CheckBoxSecret.Enabled
+                                           f.TextBoxDriverName.Text = "Dana"
+                                           f.TextBoxClass.Text = "GT"
+                                           f.CheckBoxSecret.Checked = True
+                                           f.ButtonOK.PerformClick()
+                                       Next
+                                   End Sub
+            CellClick(Main.DataGridViewMain, "OnCellDoubleClick")
         End Using
+        Assert.False(secretEnabled)
+        Assert.Equal("Dana", Main.DataGridViewMain.Rows(0).Cells("Driver").Value)
         Dim row As DataRow = Query("select * from m_tp where tp_no='7'").Rows(0)
         Assert.Equal("Dana", row("driver_name"))
         Assert.Equal(0L, row("data_hide"))
@@ -187,25 +197,31 @@ Public Class PracticeTests
     End Sub
 
     <Fact>
-    Public Sub P15_SoundsAreAskedForAndStartOrderQueuePlaysOut()
-        Start()
-        Dim sound As CMTSound = FormMain.mDecoder.mMTSound
-        sound.PlayPassSound()
-        sound.SetTimeSoundQ("31.234")
-        sound.PlayStartSound()
-        sound.PlayBeepSound()
-        sound.PlayTrackOpen()
-        sound.PlayStartHorn()
-        sound.PlayStartHorn2()
-        sound.PlayStartHorn3()
-        sound.PlayStartHorn3Countdown()
-        sound.PlayTimeUp()
-        sound.SayMinToGo("3")
-        sound.SetStartOrderSoundQ("3")
-        sound.SetStartOrderSoundQ("1")
-        Assert.True(sound.Mute)
-        sound.PlayStartOrderSound()
-        Assert.True(WaitFor(Function() Not sound.Mute, 20))
+    Public Sub P15_EachSoundPlaysToItsEnd()
+        ' The program finds wave\ beside its own file.
+        Dim hostArgs As String() = Environment.GetCommandLineArgs()
+        SetProgramArgs(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Practice2.exe"))
+        Try
+            Start()
+            Dim sound As CMTSound = FormMain.mDecoder.mMTSound
+            ' A play that never returns keeps Mute on, and every later sound is skipped.
+            For Each play As Action In {AddressOf sound.PlayPassSound, Sub() sound.SetTimeSoundQ("31.234"), AddressOf sound.PlayStartSound,
+                                        AddressOf sound.PlayBeepSound, AddressOf sound.PlayTrackOpen, AddressOf sound.PlayStartHorn,
+                                        AddressOf sound.PlayStartHorn2, AddressOf sound.PlayStartHorn3, AddressOf sound.PlayStartHorn3Countdown,
+                                        AddressOf sound.PlayTimeUp, Sub() sound.SayMinToGo("3")}
+                play()
+                Assert.True(WaitFor(Function() Not sound.Mute, 5))
+            Next
+            sound.SetStartOrderSoundQ("3")
+            sound.SetStartOrderSoundQ("1")
+            Assert.True(sound.Mute)
+            sound.PlayStartOrderSound()
+            Assert.True(WaitFor(Function() Not sound.Mute, 10))
+            ' Every clip was found and played.
+            Assert.False(File.Exists("Exception.log"))
+        Finally
+            SetProgramArgs(hostArgs)
+        End Try
     End Sub
 
     <Fact>

@@ -119,6 +119,11 @@ Public Class RaceTests
         Assert.Equal(ben, CInt(ordered.Rows(0)("id")))
         Decoder.mDB_PassData.DeleteEntry(id)
         Assert.Single(Ev.SelectEntriesTable(1).Rows)
+        ' A TP number already used in the event and class: the entry gets the generated number.
+        Dim repeated As String = "201"
+        Dim cy As Integer = Decoder.mDB_PassData.InsertEntry(Ev.EventID, 1, repeated, "Cy", "", "Red", 3, "Heat 1", 3, 1, "", 0, 1, "", 0)
+        Assert.Equal("E" & cy.ToString("000000"), repeated)
+        Assert.Equal("Cy", Ev.SelectEntriesTable(1).Select("tp_no = '" & repeated & "'")(0)("driver_name"))
     End Sub
 
     <Fact>

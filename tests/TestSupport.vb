@@ -70,10 +70,10 @@ Public MustInherit Class TempDirTest
     End Sub
 
     ''' <summary>
-    ''' Raises a grid's CellClick for its first cell, as a mouse click on it does.
+    ''' Raises a grid's CellClick (or pEvent) for its first cell, as a mouse click on it does.
     ''' </summary>
-    Public Shared Sub CellClick(pGrid As DataGridView)
-        GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(pGrid, New Object() {New DataGridViewCellEventArgs(0, 0)})
+    Public Shared Sub CellClick(pGrid As DataGridView, Optional pEvent As String = "OnCellClick")
+        GetType(DataGridView).GetMethod(pEvent, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(pGrid, New Object() {New DataGridViewCellEventArgs(0, 0)})
     End Sub
 
     ''' <summary>
@@ -98,6 +98,18 @@ Public MustInherit Class TempDirTest
         For Each p As Configuration.SettingsProperty In Practice2.My.Settings.Properties
             Practice2.My.Settings(p.Name) = New Configuration.SettingsPropertyValue(p).PropertyValue
         Next
+    End Sub
+
+    <Runtime.InteropServices.DllImport("__Internal")>
+    Private Shared Function mono_runtime_set_main_args(pArgc As Integer, pArgv As String()) As Integer
+    End Function
+
+    ''' <summary>
+    ''' Sets the command line that Mono reports. Application.StartupPath is the folder of its first
+    ''' word, which in a test is the test host's, not the program's.
+    ''' </summary>
+    Public Shared Sub SetProgramArgs(ParamArray pArgs As String())
+        mono_runtime_set_main_args(pArgs.Length, pArgs)
     End Sub
 
     Public Shared Function PrivateField(pObject As Object, pName As String) As Object
@@ -222,3 +234,39 @@ Public Class DecoderDevice
         MyBase.New("DecoderStandIn.exe", pArgs(0) = "tcp", pArgs)
     End Sub
 End Class
+
+''' <summary>
+''' A program's windows on the X display, found by their names with xdotool; Close asks one to close as a
+''' window manager's close button does (WM_DELETE_WINDOW).
+''' </summary>
+Public Module XWindow
+    Private Declare Function XOpenDisplay Lib "libX11.so.6" (pName As IntPtr) As IntPtr
+    Private Declare Function XInternAtom Lib "libX11.so.6" (pDisplay As IntPtr, pName As String, pOnlyIfExists As Boolean) As IntPtr
+    Private Declare Function XSendEvent Lib "libX11.so.6" (pDisplay As IntPtr, pWindow As IntPtr, pPropagate As Boolean, pMask As IntPtr, pEvent As IntPtr()) As Integer
+    Private Declare Function XCloseDisplay Lib "libX11.so.6" (pDisplay As IntPtr) As Integer
+
+    ''' <summary>
+    ''' The windows whose name matches pName.
+    ''' </summary>
+    Public Function Find(pName As String) As String()
+        Dim info As New ProcessStartInfo("xdotool", "search --name """ & pName & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using search As Process = Process.Start(info)
+            Find = search.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            search.WaitForExit()
+        End Using
+    End Function
+
+    Public Sub Close(pWindow As String)
+        Dim display As IntPtr = XOpenDisplay(IntPtr.Zero)
+        ' An XClientMessageEvent as 24 longs: type, serial, send_event, display, window,
+        ' message_type, format, then the data.
+        Dim message(23) As IntPtr
+        message(0) = New IntPtr(33)
+        message(4) = New IntPtr(CLng(pWindow))
+        message(5) = XInternAtom(display, "WM_PROTOCOLS", False)
+        message(6) = New IntPtr(32)
+        message(7) = XInternAtom(display, "WM_DELETE_WINDOW", False)
+        XSendEvent(display, message(4), False, IntPtr.Zero, message)
+        XCloseDisplay(display)
+    End Sub
+End Module

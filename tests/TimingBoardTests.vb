@@ -54,6 +54,32 @@ Public Class TimingBoardTests
     End Sub
 
     <Fact>
+    Public Sub T1_T6_SettingsKeptFromRunToRunOfTheProgram()
+        ' The program's own process on a new HOME, closed and started again: its title still shows
+        ' the default track name, and that is what it saves again.
+        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(BoardDir, "TimingBoardHD.exe") & """") With {.UseShellExecute = False}
+        info.EnvironmentVariables("HOME") = WorkDir
+        info.EnvironmentVariables.Remove("XDG_DATA_HOME")
+        ' Windows of the test's own process are left out.
+        Dim stale As String() = XWindow.Find(".")
+        For run As Integer = 1 To 2
+            Using boardProcess As Process = Process.Start(info)
+                Dim window As String = Nothing, title As String = Nothing
+                WaitFor(Function()
+                            window = XWindow.Find("Timing Board").Except(stale).FirstOrDefault()
+                            title = XWindow.Find("^Track Name$").Except(stale).FirstOrDefault()
+                            Return window IsNot Nothing AndAlso title IsNot Nothing
+                        End Function, 20)
+                If window Is Nothing Then boardProcess.Kill() Else XWindow.Close(window)
+                Assert.True(boardProcess.WaitForExit(20000))
+                Assert.NotNull(title)
+            End Using
+        Next
+        Dim config As String = File.ReadAllText(Directory.GetFiles(WorkDir, "user.config", SearchOption.AllDirectories).Single())
+        Assert.Matches("name=""TrackName"" serializeAs=""String"">\s*<value>Track Name</value>", config)
+    End Sub
+
+    <Fact>
     Public Sub T2_OverallBoardInBestLapOrderWithAddedColumn()
         OpenBoard()
         Assert.Equal("OVERALL", Board.LabelClassName.Text)

@@ -81,6 +81,16 @@ Public Class WebTests
         ' No address registered: no mail.
         Assert.False(FormMain.mDecoder.LapMailNow(2))
         Assert.Equal(2, Directory.GetFiles(outbox).Length)
+
+        ' With lap mail off, the menu says that nothing was sent.
+        Practice2.My.Settings.lapMail = False
+        Assert.True(WaitFor(Function() Main.DataGridViewMain.Rows.Count = 2))
+        CellClick(Main.DataGridViewMain)
+        CellClick(Main.DataGridViewSessions)
+        Main.LapMailToolStripMenuItem.PerformClick()
+        Assert.Equal(2, Directory.GetFiles(outbox).Length)
+        Assert.Contains("Lap mail is off", Dialogs.Single())
+        Dialogs.Clear()
     End Sub
 
     <Fact>

@@ -516,8 +516,11 @@ Public Class CDatabaseWrite
                         ' ByRef, so the caller sees the replacement. A second failure propagates.
                         Dim tPreTpNo As String = tID.ToString("0000000")
                         pTpNo = "E" & tPreTpNo.Substring(tPreTpNo.Length - 6)
-                        tCommand.Parameters("@tp_no").Value = pTpNo
-                        tCommand.ExecuteNonQuery()
+                        ' The failed command is not run again; a copy of it is.
+                        Using tRetry As SQLiteCommand = tCommand.Clone()
+                            tRetry.Parameters("@tp_no").Value = pTpNo
+                            tRetry.ExecuteNonQuery()
+                        End Using
                     End Try
                 End Using
 

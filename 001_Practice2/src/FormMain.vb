@@ -110,6 +110,18 @@ Public Class FormMain
         RefreshLists()
     End Sub
 
+    ''' <summary>
+    ''' Names the chosen transponder's driver, registered or only seen on the track; the secret
+    ''' flag stays with the driver list's admin mode.
+    ''' </summary>
+    Private Sub DataGridViewMain_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridViewMain.CellDoubleClick
+        If e.RowIndex < 0 Then Exit Sub
+        Using f As New FormTP
+            f.SetTPNum(MainTable.Rows(e.RowIndex)("TPNum").ToString)
+            If f.ShowDialog() = DialogResult.OK Then RefreshLists()
+        End Using
+    End Sub
+
     Private Sub DataGridViewSessions_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridViewSessions.CellClick
         If e.RowIndex < 0 Then Exit Sub
         mSelectedSession = CInt(SessionTable.Rows(e.RowIndex)("session_id"))
@@ -145,7 +157,9 @@ Public Class FormMain
 
     Private Sub LapMailToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LapMailToolStripMenuItem.Click
         If mSelectedSession = 0 Then Exit Sub
-        If mDecoder.LapMailNow(mSelectedSession) Then
+        If Not My.Settings.lapMail Then
+            MessageBox.Show("Lap mail is off in the settings (lapMail)", "info", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        ElseIf mDecoder.LapMailNow(mSelectedSession) Then
             MessageBox.Show("Lap mail sent", "info", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Else
             MessageBox.Show("Lap mail not sent", "info", MessageBoxButtons.OK, MessageBoxIcon.Warning)
