@@ -86,7 +86,8 @@ Public Class DecoderTests
         Device = Nothing
         Assert.True(WaitFor(Function() Not FormMain.mDecoder.DecoderConnected, 20))
 
-        ' Every 12 readings add one row to noise.db.
+        ' Every 12 readings add one row to noise.db, which the first of them makes.
+        File.Delete("noise.db")
         Dim noise As New CNoiseData
         For i As Integer = 1 To 12
             noise.SetData(i)

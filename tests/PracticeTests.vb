@@ -78,6 +78,31 @@ Public Class PracticeTests
     End Sub
 
     <Fact>
+    Public Sub P3_PassingsWhileAnotherConnectionHoldsLap2db()
+        Start()
+        Using other As New System.Data.SQLite.SQLiteConnection("Data Source=lap2.db;Password=YOUR_DB_PASSWORD")
+            other.Open()
+            Dim exec = Sub(pSql As String)
+                           Using command As New System.Data.SQLite.SQLiteCommand(pSql, other)
+                               command.ExecuteNonQuery()
+                           End Using
+                       End Sub
+            ' A reader's open transaction: the crossing is written, its COMMIT is busy, and the
+            ' next crossing's commit takes both.
+            exec("BEGIN") : exec("select count(*) from session_h")
+            Pass("7", 36000000)
+            exec("COMMIT")
+            Pass("7", 36030000)
+            Assert.Equal(2L, Query("select count(*) from session_d").Rows(0)(0))
+            ' A writer's lock: the crossing fails, and the failure is logged.
+            exec("BEGIN IMMEDIATE")
+            Pass("7", 36060000)
+            exec("COMMIT")
+            Assert.Contains("SetPassData", File.ReadAllText("Exception.log"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub P7_MainListSessionsAndLapsOnScreen()
         Start()
         FormMain.mDecoder.mDB_PassData.SaveTPInfo("8", "Hidden", "", "", "GT", "", 1)
@@ -85,9 +110,6 @@ Public Class PracticeTests
         Pass("8", 36000000) : Pass("8", 36031000)
         Assert.True(WaitFor(Function() Main.DataGridViewMain.Rows.Count = 2))
         Main.Close()
-        ' The closed program's reader of driver 8 keeps the file locked until it is collected.
-        GC.Collect()
-        GC.WaitForPendingFinalizers()
         Practice2.My.Settings.secretMode = True
         Start()
         Assert.Equal(1, Main.DataGridViewMain.Rows.Count)

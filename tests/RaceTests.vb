@@ -165,6 +165,9 @@ Public Class RaceTests
         Pass("11", 1000000) : Pass("11", 1030000) : Pass("11", 1059000)
         Pass("12", 1000000) : Pass("12", 1031000) : Pass("12", 1062000)
         Decoder.RaceStop()
+        ' Closed and opened again, as a new start of the program does: the file takes writes.
+        Decoder.DBClose()
+        Decoder.DBOpen()
         Decoder.mDB_PassData.SummarizeResultBest(Ev.EventID, 1, 0)
         Dim result As DataTable = Decoder.mDB_UI_ReadOnly.SelectResultTotal(Ev.EventID, 1, 0, 0)
         Assert.Equal("11", result.Rows(0)("TpNo").ToString)

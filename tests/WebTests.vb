@@ -63,18 +63,18 @@ Public Class WebTests
         Practice2.My.Settings.lapMailClassResult = True
         Practice2.My.Settings.mailAddress = "track@example.com"
         Start()
-        FormMain.mDecoder.mDB_PassData.SaveTPInfo("7", "Dana", "", "", "GT", "dana@example.com", 0)
+        FormMain.mDecoder.mDB_PassData.SaveTPInfo("7", "Dana & Co", "", "", "GT", "dana+gt@example.com", 0)
         Pass("7", 36000000) : Pass("7", 36030000) : Pass("7", 36059000)
         Pass("8", 36000000) : Pass("8", 36031000)
         FormMain.mDecoder.ChkTimeOutAll(36059000 + 61000)
         Dim outbox As String = Path.Combine(WorkDir, "outbox")
         Assert.True(WaitFor(Function() Directory.GetFiles(outbox).Length = 1))
         Dim mail As String = File.ReadAllText(Directory.GetFiles(outbox)(0))
-        Assert.StartsWith("To: dana@example.com" & vbLf & "From: track@example.com" & vbLf & "Subject: Lap Time Mail Service", mail)
+        Assert.StartsWith("To: dana+gt@example.com" & vbLf & "From: track@example.com" & vbLf & "Subject: Lap Time Mail Service", mail)
         Assert.Contains("Best Lap: 29.000 (2)", mail)
         Assert.Contains("Forecast Pace:", mail)
         Assert.Contains("LAP 002  00:59.000  29.000  -- BL --", mail)
-        Assert.Contains("P1 29.000 Dana", mail)
+        Assert.Contains("P1 29.000 Dana & Co", mail)
 
         Assert.True(FormMain.mDecoder.LapMailNow(1))
         Assert.Equal(2, Directory.GetFiles(outbox).Length)

@@ -871,9 +871,9 @@ Public Class CDatabaseWrite
             Catch ex As SQLiteException
                 PostExceptionLog("CDatabase_PassData.TrCommit, err_cd = " + ex.ErrorCode.ToString, ex.Message)
             Finally
-                ' The flag is cleared even when COMMIT throws, so the next TrStart issues BEGIN
-                ' instead of skipping it.
-                _inTransaction = False
+                ' A COMMIT that failed as busy leaves the transaction open, so the flag follows the
+                ' connection: the next TrStart skips BEGIN and the next TrCommit commits it all.
+                _inTransaction = Not _connection.AutoCommit
             End Try
         End If
     End Sub
@@ -2101,45 +2101,46 @@ Public Class CDatabaseWrite
     '  1.m_carnoに未読み込みのドライバーだった場合（出走登録されていない場合）、そのままTPNoに無名表示こちらのTPNoはネット検索にも使用
     Public Sub GetDriverInfoPractice(pTPN As String, ByRef pDriverName As String, ByRef pClassName As String, ByRef pTeamName As String, ByRef pHide As Boolean)
 
-        Dim tDataReader As SQLiteDataReader
         ' Open DB after locked
-        Dim tCommand As SQLiteCommand = _connection.CreateCommand()
-        tCommand.CommandText = "select driver_name, team, class, data_hide from m_tp where tp_no = @tp_no"
-        tCommand.Parameters.AddWithValue("@tp_no", If(pTPN, ""))
-        tDataReader = tCommand.ExecuteReader()
-        tDataReader.Read()
-        ' HasRows is checked after Read, so an unregistered tp_no falls through to the code below.
-        If tDataReader.HasRows = True Then
-            If IsDBNull(tDataReader("driver_name")) = False Then
-                pDriverName = CStr(tDataReader("driver_name"))
-            Else
-                pDriverName = ""
-            End If
+        Using tCommand As SQLiteCommand = _connection.CreateCommand()
+            tCommand.CommandText = "select driver_name, team, class, data_hide from m_tp where tp_no = @tp_no"
+            tCommand.Parameters.AddWithValue("@tp_no", If(pTPN, ""))
+            Using tDataReader As SQLiteDataReader = tCommand.ExecuteReader()
+                tDataReader.Read()
+                ' HasRows is checked after Read, so an unregistered tp_no falls through to the code below.
+                If tDataReader.HasRows = True Then
+                    If IsDBNull(tDataReader("driver_name")) = False Then
+                        pDriverName = CStr(tDataReader("driver_name"))
+                    Else
+                        pDriverName = ""
+                    End If
 
-            If IsDBNull(tDataReader("class")) = False Then
-                pClassName = CStr(tDataReader("class"))
-            Else
-                pClassName = ""
-            End If
+                    If IsDBNull(tDataReader("class")) = False Then
+                        pClassName = CStr(tDataReader("class"))
+                    Else
+                        pClassName = ""
+                    End If
 
-            If IsDBNull(tDataReader("team")) = False Then
-                pTeamName = CStr(tDataReader("team"))
-            Else
-                pTeamName = ""
-            End If
+                    If IsDBNull(tDataReader("team")) = False Then
+                        pTeamName = CStr(tDataReader("team"))
+                    Else
+                        pTeamName = ""
+                    End If
 
-            If IsDBNull(tDataReader("data_hide")) = False Then
-                ' Only 1 hides the data; NULL or any other value shows it.
-                If tDataReader("data_hide") = 1 Then
-                    pHide = True
-                Else
-                    pHide = False
+                    If IsDBNull(tDataReader("data_hide")) = False Then
+                        ' Only 1 hides the data; NULL or any other value shows it.
+                        If tDataReader("data_hide") = 1 Then
+                            pHide = True
+                        Else
+                            pHide = False
+                        End If
+                    Else
+                        pHide = False
+                    End If
+                    Return
                 End If
-            Else
-                pHide = False
-            End If
-            Return
-        End If
+            End Using
+        End Using
 
         ' For an unregistered tp_no the TP number becomes the name. Class and team keep whatever
         ' the caller passed in.
@@ -2159,48 +2160,48 @@ Public Class CDatabaseWrite
     ''' <param name="pCarNo">Car number.</param>
     Public Sub GetDriverInfoRace(pEventId As Integer, pTPN As String, pClassID As Integer, pHeatName As String, pRoundCd As Integer, pRoundNum As Integer, ByRef pDriverName As String, ByRef pClassName As String, ByRef pTeamName As String, ByRef pCarNo As Integer)
 
-        Dim tDataReader As SQLiteDataReader
-
         ' Open DB after locked
-        Dim tCommand As SQLiteCommand = _connection.CreateCommand()
-        ' The inner join to m_class on both event and class id means an entry whose class row is
-        ' missing counts as not found. The left join keeps the entry when m_car_no has no row for
-        ' this round and heat. car_no is then NULL and pCarNo keeps its value.
-        tCommand.CommandText = "select * from (" & _
-                                    "select e.tp_no, e.driver_name, e.driver_team, c.class_name " & _
-                                    "from m_entry e, m_class c " & _
-                                    "where e.class_id = c.id and e.event_id =c.event_id " & _
-                                        "and e.event_id = @event_id " & _
-                                        "and e.tp_no = @tp_no " & _
-                                        "and e.class_id = @class_id" & _
-                               ") e left join (" & _
-                                    "select tp_no, car_no from m_car_no " & _
-                                    "where event_id = @event_id" & _
-                                        " and class_id = @class_id" & _
-                                        " and round_cd = @round_cd" & _
-                                        " and round_num = @round_num" & _
-                                        " and heat = @heat" & _
-                               ") n on e.tp_no = n.tp_no"
-        tCommand.Parameters.AddWithValue("@event_id", pEventId)
-        tCommand.Parameters.AddWithValue("@tp_no", If(pTPN, ""))
-        tCommand.Parameters.AddWithValue("@class_id", pClassID)
-        tCommand.Parameters.AddWithValue("@round_cd", pRoundCd)
-        tCommand.Parameters.AddWithValue("@round_num", pRoundNum)
-        tCommand.Parameters.AddWithValue("@heat", If(pHeatName, ""))
+        Using tCommand As SQLiteCommand = _connection.CreateCommand()
+            ' The inner join to m_class on both event and class id means an entry whose class row is
+            ' missing counts as not found. The left join keeps the entry when m_car_no has no row for
+            ' this round and heat. car_no is then NULL and pCarNo keeps its value.
+            tCommand.CommandText = "select * from (" & _
+                                        "select e.tp_no, e.driver_name, e.driver_team, c.class_name " & _
+                                        "from m_entry e, m_class c " & _
+                                        "where e.class_id = c.id and e.event_id =c.event_id " & _
+                                            "and e.event_id = @event_id " & _
+                                            "and e.tp_no = @tp_no " & _
+                                            "and e.class_id = @class_id" & _
+                                   ") e left join (" & _
+                                        "select tp_no, car_no from m_car_no " & _
+                                        "where event_id = @event_id" & _
+                                            " and class_id = @class_id" & _
+                                            " and round_cd = @round_cd" & _
+                                            " and round_num = @round_num" & _
+                                            " and heat = @heat" & _
+                                   ") n on e.tp_no = n.tp_no"
+            tCommand.Parameters.AddWithValue("@event_id", pEventId)
+            tCommand.Parameters.AddWithValue("@tp_no", If(pTPN, ""))
+            tCommand.Parameters.AddWithValue("@class_id", pClassID)
+            tCommand.Parameters.AddWithValue("@round_cd", pRoundCd)
+            tCommand.Parameters.AddWithValue("@round_num", pRoundNum)
+            tCommand.Parameters.AddWithValue("@heat", If(pHeatName, ""))
 
-        tDataReader = tCommand.ExecuteReader()
-        tDataReader.Read()
+            Using tDataReader As SQLiteDataReader = tCommand.ExecuteReader()
+                tDataReader.Read()
 
-        ' A NULL column leaves its ByRef value untouched. When nothing is found, only the name is
-        ' set, to the TP number.
-        If tDataReader.HasRows = True Then
-            If IsDBNull(tDataReader("driver_name")) = False Then pDriverName = CStr(tDataReader("driver_name"))
-            If IsDBNull(tDataReader("class_name")) = False Then pClassName = CStr(tDataReader("class_name"))
-            If IsDBNull(tDataReader("driver_team")) = False Then pTeamName = CStr(tDataReader("driver_team"))
-            If IsDBNull(tDataReader("car_no")) = False Then pCarNo = CInt(tDataReader("car_no"))
-        Else
-            pDriverName = pTPN
-        End If
+                ' A NULL column leaves its ByRef value untouched. When nothing is found, only the name is
+                ' set, to the TP number.
+                If tDataReader.HasRows = True Then
+                    If IsDBNull(tDataReader("driver_name")) = False Then pDriverName = CStr(tDataReader("driver_name"))
+                    If IsDBNull(tDataReader("class_name")) = False Then pClassName = CStr(tDataReader("class_name"))
+                    If IsDBNull(tDataReader("driver_team")) = False Then pTeamName = CStr(tDataReader("driver_team"))
+                    If IsDBNull(tDataReader("car_no")) = False Then pCarNo = CInt(tDataReader("car_no"))
+                Else
+                    pDriverName = pTPN
+                End If
+            End Using
+        End Using
 
     End Sub
 

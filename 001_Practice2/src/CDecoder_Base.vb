@@ -931,7 +931,7 @@ Public Class CDecoder_Base
     ''' difference is treated as a wrap past 86400000 (24 hours).
     ''' </summary>
     Public Sub SetPassData(pPassRecTime As String, pTPnum As String, pPassTime As Long, pNumOfHit As Integer, pSigStrength As Integer, pEventID As Integer, pClassID As Integer, pRoundCD As Integer, pRoundNum As Integer, pHeatName As String)
-        ' Only SQLiteException is caught here, and it is not logged. Other exceptions propagate to
+        ' Only SQLiteException is caught and logged here. Other exceptions propagate to
         ' PassDataProcess, which logs them.
         Try
             Dim lapD As LapData
@@ -1295,6 +1295,7 @@ Public Class CDecoder_Base
             _dirtyFlg = True
 
         Catch ex As SQLite.SQLiteException
+            PostExceptionLog("CDecoder_Base.SetPassData err_cd = " & ex.ErrorCode.ToString, ex.Message)
         End Try
     End Sub
 

@@ -136,9 +136,9 @@ Public Class CMailSender
         Header = FormMain.mDecoder.mDB_UI_ReadOnly.GetLapHeader(pSesionID)
         Text = FormMain.mDecoder.mDB_UI_ReadOnly.GetLapBody(pSesionID)
         FormMain.mDecoder.mDB_UI_ReadOnly.CloseDBReadOnly()
-        ' Values are joined as they stand. The mail text is the header directly followed by the
-        ' body.
-        Dim postData As String = "to=" & sendTo & "&from=" & sendFrom & "&key=" & key & "&mail_subject=" & subject & "&cult=" & cult & "&mail_text=" & Header & Text
+        ' Each value is URL encoded, so that an ampersand, equals, plus or percent sign stays in its
+        ' field. The mail text is the header directly followed by the body.
+        Dim postData As String = "to=" & System.Net.WebUtility.UrlEncode(sendTo) & "&from=" & System.Net.WebUtility.UrlEncode(sendFrom) & "&key=" & System.Net.WebUtility.UrlEncode(key) & "&mail_subject=" & System.Net.WebUtility.UrlEncode(subject) & "&cult=" & System.Net.WebUtility.UrlEncode(cult) & "&mail_text=" & System.Net.WebUtility.UrlEncode(Header & Text)
 
         'WebClientオブジェクトを作成する
         Dim hWC = New System.Net.WebClient()

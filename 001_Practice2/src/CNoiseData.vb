@@ -50,8 +50,10 @@ Public Class CNoiseData
                 Me.Connection.ConnectionString = "Version=3;Data Source=noise.db;New=True;Compress=True;Pooling=True;Password=YOUR_DB_PASSWORD;"
                 Me.Connection.SetPassword("YOUR_DB_PASSWORD")
                 Me.Connection.Open()
-                ' CreateTables closes the connection again before it returns.
+                ' CreateTables closes the connection again before it returns, so it is opened
+                ' once more for the caller.
                 Me.CreateTables()
+                Me.Connection.Open()
             End If
         End If
     End Sub

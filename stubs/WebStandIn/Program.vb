@@ -59,26 +59,14 @@ Module Program
     End Function
 
     ''' <summary>
-    ''' The program joins the fields without encoding them, so the mail text, which comes last,
-    ''' runs to the end of the body.
+    ''' The fields of a URL-encoded form.
     ''' </summary>
     Private Function ParseForm(pBody As String) As Dictionary(Of String, String)
         Dim form As New Dictionary(Of String, String)
-        Dim rest As String = pBody
-        While rest <> ""
-            Dim eq As Integer = rest.IndexOf("="c)
-            If eq < 0 Then Exit While
-            Dim key As String = rest.Substring(0, eq)
-            rest = rest.Substring(eq + 1)
-            Dim amp As Integer = If(key = "mail_text", -1, rest.IndexOf("&"c))
-            If amp < 0 Then
-                form(key) = rest
-                rest = ""
-            Else
-                form(key) = rest.Substring(0, amp)
-                rest = rest.Substring(amp + 1)
-            End If
-        End While
+        For Each pair As String In pBody.Split("&"c)
+            Dim eq As Integer = pair.IndexOf("="c)
+            If eq > 0 Then form(WebUtility.UrlDecode(pair.Substring(0, eq))) = WebUtility.UrlDecode(pair.Substring(eq + 1))
+        Next
         Return form
     End Function
 
