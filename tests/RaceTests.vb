@@ -173,6 +173,9 @@ Public Class RaceTests
         Assert.Equal("11", result.Rows(0)("TpNo").ToString)
         Assert.Equal(29.0, CDbl(result.Rows(0)("Best Lap")))
         Assert.Equal("12", result.Rows(1)("TpNo").ToString)
+        ' Secret mode leaves out a driver whose timing data is hidden.
+        Decoder.mDB_PassData.InsertSuggestHide("12", "Ben", "", "Team")
+        Assert.Equal("11", Decoder.mDB_UI_ReadOnly.SelectBestLapDrivers(Ev.EventID, "", True).Rows.Cast(Of DataRow).Single()("TPNum"))
         Dim point As New PointResult With {.EventID = Ev.EventID, .ClassID = 1, .RoundCd = 0, .TpN = "11"}
         point.Point(1) = 10 : point.TotalPoint(1) = 10
         Decoder.mDB_PassData.InsertResultPointBatch(New List(Of PointResult) From {point})

@@ -88,10 +88,11 @@ Public Class CDatabaseRead
     Private Function FillDataTable(pCommand As SQLiteCommand) As DataTable
         OpenDBReadOnly()
         Dim resultDataTable As DataTable = New DataTable
-        Using da As New SQLiteDataAdapter(pCommand)
-            da.Fill(resultDataTable)
+        Using pCommand
+            Using da As New SQLiteDataAdapter(pCommand)
+                da.Fill(resultDataTable)
+            End Using
         End Using
-        pCommand.Dispose()
         Return resultDataTable
     End Function
 
@@ -539,13 +540,14 @@ Public Class CDatabaseRead
 
     ''' <summary>
     ''' One row per transponder, ordered by its fastest best_lap in the event. Class and Driver
-    ''' come from one of the grouped rows. An empty pClassName means all classes.
+    ''' come from one of the grouped rows. An empty pClassName means all classes. Secret mode
+    ''' leaves out the entries whose timing data is hidden (m_suggest_hide).
     ''' </summary>
     Public Function SelectBestLapDrivers(ByVal pEventId As Integer, ByVal pClassName As String, ByVal pSecretMode As Boolean) As DataTable
         Dim className As String = ""
         If pClassName <> "" Then className = " and c.class_name = @class_name "
         Dim secret As String = ""
-        If pSecretMode Then secret = " and (m_tp.data_hide = 0 or m_tp.data_hide is null)"
+        If pSecretMode Then secret = " and not exists (select 1 from m_suggest_hide s where s.tp_no = e.tp_no and s.driver_name = e.driver_name and s.driver_memo = e.driver_memo and s.driver_team = e.driver_team)"
         Dim command As SQLiteCommand = _connection.CreateCommand
         command.CommandText = "select h.tp_no TPNum, c.class_name Class, e.driver_name Driver from session_h h, m_entry e, m_class c " & _
             " where h.tp_no = e.tp_no And h.event_id = e.event_id and e.class_id = c.id and e.event_id = c.event_id " & _

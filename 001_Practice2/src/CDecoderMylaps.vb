@@ -412,7 +412,7 @@ L_00_NEXT:
                 Return False
             End If
 
-            If Me.ChkChar(sd, 0, "@") Then
+            If Me.ChkChar(sd, 1, "@") Then
                 Me.WriteDebugLog("error A")
                 Me.WriteDebugLog(sd)
                 MessageBox.Show("error A")
@@ -453,7 +453,7 @@ L_00_NEXT:
                 Return False
             End If
 
-            If Me.ChkChar(sd, 0, "@") Then
+            If Me.ChkChar(sd, 1, "@") Then
                 Me.WriteDebugLog("error B")
                 Me.WriteDebugLog(sd)
                 MessageBox.Show("error B")
@@ -474,7 +474,8 @@ L_00_NEXT:
         ' "デコーダー・ボブ（0b11111111）への応答を検証し、デコーダーの内部時計（時、分、秒）コマンド。"
 
         ' タイマー設定
-        Dim initVal As Integer = Date.Now.Second + (Date.Now.Minute * 60) + (Date.Now.Hour * 3600)
+        Dim setNow As Date = Date.Now
+        Dim initVal As Integer = setNow.Second + (setNow.Minute * 60) + (setNow.Hour * 3600)
         Dim waitTran As String = "?;" & sdid & ";0;9;" & initVal.ToString & ";"
 
         Me.SerialWrite(waitTran)

@@ -655,7 +655,7 @@ Public Class CDecoder_Base
     Public Sub PostExceptionLog(pFunctionName As String, pErrorMsg As String)
         ' Appends to Exception.log in the current directory, not to exceptionLogFileName.
         My.Computer.FileSystem.WriteAllText("Exception.log",
-                                            Now.ToString & " " & pFunctionName & " " & pErrorMsg & vbCrLf, True, System.Text.Encoding.ASCII)
+                                            Now.ToString & " " & pFunctionName & " " & pErrorMsg & vbCrLf, True, System.Text.Encoding.UTF8)
     End Sub
 
     ''' <summary>

@@ -248,7 +248,7 @@ Public Class CEvent
         FinalRaceCount = 0
         CmbRoundList.Clear()
         CmbClassList.Clear()
-        CmbRoundList.Clear()
+        CmbHeatList.Clear()
 
         ClassList.Clear()
     End Sub

@@ -4,7 +4,9 @@
 ''' </summary>
 Public Class CMailSender
 
-    Private MailQ As New Queue(Of Integer)
+    ' Session IDs are queued on the decoder's threads and taken on the worker's, so the queue is a
+    ' thread-safe one.
+    Private MailQ As New Concurrent.ConcurrentQueue(Of Integer)
     Private SendTimer As New Timer
     Private BWSendMail As New System.ComponentModel.BackgroundWorker
 
@@ -48,6 +50,7 @@ Public Class CMailSender
     Private Sub BWSendMail_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
         If e.Cancelled Then
         ElseIf e.Error IsNot Nothing Then
+            My.Computer.FileSystem.WriteAllText("Exception.log", Now.ToString() & " BWSendMail " & e.Error.Message & vbCrLf, True, System.Text.Encoding.UTF8)
         End If
         ' Restarted after a cancel or an error too, so polling continues after a failed pass.
         SendTimer.Start()
@@ -65,7 +68,8 @@ Public Class CMailSender
             ' tick. A failed send is dequeued and not queued again.
             Dim Count As Integer = MailQ.Count
             For i As Integer = 0 To Count - 1
-                SendMail(MailQ.Dequeue)
+                Dim sessionId As Integer
+                If MailQ.TryDequeue(sessionId) Then SendMail(sessionId)
             Next
             ' This is the number of IDs dequeued, not the number of mails accepted by the server.
             result = Count

@@ -20,10 +20,14 @@ Public Class CNetwork
             webResponse = CType(webRequest.GetResponse(), System.Net.HttpWebResponse)
 
             Return True
+        Catch ex As System.Net.WebException
+            ' An HTTP error status comes with a response of its own, closed here.
+            If ex.Response IsNot Nothing Then ex.Response.Close()
+            Return False
         Catch
             Return False
         Finally
-            ' Closing the response releases its connection on both the success and failure paths.
+            ' Closing the response releases its connection on the success path.
             If webResponse IsNot Nothing Then
                 webResponse.Close()
             End If

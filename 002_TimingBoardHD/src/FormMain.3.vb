@@ -139,10 +139,13 @@ Partial Public Class FormMain
 
     '位置保存
     Private Sub SaveScreenPos()
-        My.Settings.FormHight = Me.Size.Height
-        My.Settings.FormWidth = Me.Size.Width
-        My.Settings.FormPosX = Me.Location.X
-        My.Settings.FormPosY = Me.Location.Y
+        ' A maximised window's own corner sits off the screen's edge, so its normal place and size
+        ' are saved.
+        Dim normalBounds As Rectangle = If(Me.WindowState = FormWindowState.Normal, Me.Bounds, Me.RestoreBounds)
+        My.Settings.FormHight = normalBounds.Height
+        My.Settings.FormWidth = normalBounds.Width
+        My.Settings.FormPosX = normalBounds.X
+        My.Settings.FormPosY = normalBounds.Y
         If Me.WindowState = FormWindowState.Maximized Then
             My.Settings.MaxScreen = True
         Else
