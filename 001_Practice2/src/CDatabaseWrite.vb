@@ -25,8 +25,8 @@ Public Class CDatabaseWrite
         End Get
     End Property
     ''' <summary>
-    ''' True only between a BEGIN issued by TrStart and the next COMMIT. It is cleared on every
-    ''' open, commit and Shutdown.
+    ''' True only between a BEGIN issued by TrStart and the next COMMIT that succeeds. It is
+    ''' cleared on every open, committed transaction and Shutdown.
     ''' </summary>
     Private _inTransaction As Boolean = False   ' Set True in TrStart
     ''' <summary>
