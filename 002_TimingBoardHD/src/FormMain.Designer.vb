@@ -1,5 +1,21 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Class FormMain
     Inherits System.Windows.Forms.Form
+
+    'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
+    <System.Diagnostics.DebuggerNonUserCode()>
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Windows フォーム デザイナーで必要です。
+    Private components As ComponentModel.IContainer
 
     'メモ: 以下のプロシージャは Windows フォーム デザイナーで必要です。
     'Windows フォーム デザイナーを使用して変更できます。  
@@ -2377,4 +2393,169 @@ Partial Class FormMain
 
     End Sub
 
+    Friend WithEvents TimerUpdate As System.Windows.Forms.Timer
+    Friend WithEvents GroupBoxTitle As System.Windows.Forms.GroupBox
+    Friend WithEvents LabelClassName As System.Windows.Forms.Label
+    Friend WithEvents LabelTime As System.Windows.Forms.Label
+    Friend WithEvents TimerTime As System.Windows.Forms.Timer
+    Friend WithEvents LabelName As System.Windows.Forms.Label
+    Friend WithEvents LabelLap As System.Windows.Forms.Label
+    Friend WithEvents LabelBestLap As System.Windows.Forms.Label
+    Friend WithEvents LabelBestC3Lap As System.Windows.Forms.Label
+    Friend WithEvents PictureBoxBar As System.Windows.Forms.PictureBox
+    Friend WithEvents LabelName2 As System.Windows.Forms.Label
+    Friend WithEvents LabelLap2 As System.Windows.Forms.Label
+    Friend WithEvents LabelLastLapTime2 As System.Windows.Forms.Label
+    Friend WithEvents LabelBestLap2 As System.Windows.Forms.Label
+    Friend WithEvents LabelBestLap1 As System.Windows.Forms.Label
+    Friend WithEvents LabelLastLapTime1 As System.Windows.Forms.Label
+    Friend WithEvents LabelLap1 As System.Windows.Forms.Label
+    Friend WithEvents LabelName1 As System.Windows.Forms.Label
+    Friend WithEvents LabelBestLap3 As System.Windows.Forms.Label
+    Friend WithEvents LabelLastLapTime3 As System.Windows.Forms.Label
+    Friend WithEvents LabelLap3 As System.Windows.Forms.Label
+    Friend WithEvents LabelName3 As System.Windows.Forms.Label
+    Friend WithEvents LabelBestLap4 As System.Windows.Forms.Label
+    Friend WithEvents LabelLastLapTime4 As System.Windows.Forms.Label
+    Friend WithEvents LabelLap4 As System.Windows.Forms.Label
+    Friend WithEvents LabelName4 As System.Windows.Forms.Label
+    Friend WithEvents LabelBestLap5 As System.Windows.Forms.Label
+    Friend WithEvents LabelLastLapTime5 As System.Windows.Forms.Label
+    Friend WithEvents LabelLap5 As System.Windows.Forms.Label
+    Friend WithEvents LabelName5 As System.Windows.Forms.Label
+    Friend WithEvents LabelBestLap6 As System.Windows.Forms.Label
+    Friend WithEvents LabelLastLapTime6 As System.Windows.Forms.Label
+    Friend WithEvents LabelLap6 As System.Windows.Forms.Label
+    Friend WithEvents LabelName6 As System.Windows.Forms.Label
+    Friend WithEvents LabelBestLap7 As System.Windows.Forms.Label
+    Friend WithEvents LabelLastLapTime7 As System.Windows.Forms.Label
+    Friend WithEvents LabelLap7 As System.Windows.Forms.Label
+    Friend WithEvents LabelName7 As System.Windows.Forms.Label
+    Friend WithEvents LabelBestLap8 As System.Windows.Forms.Label
+    Friend WithEvents LabelLastLapTime8 As System.Windows.Forms.Label
+    Friend WithEvents LabelLap8 As System.Windows.Forms.Label
+    Friend WithEvents LabelName8 As System.Windows.Forms.Label
+    Friend WithEvents LabelBestLap9 As System.Windows.Forms.Label
+    Friend WithEvents LabelLastLapTime9 As System.Windows.Forms.Label
+    Friend WithEvents LabelLap9 As System.Windows.Forms.Label
+    Friend WithEvents LabelName9 As System.Windows.Forms.Label
+    Friend WithEvents LabelBestLap10 As System.Windows.Forms.Label
+    Friend WithEvents LabelLastLapTime10 As System.Windows.Forms.Label
+    Friend WithEvents LabelLap10 As System.Windows.Forms.Label
+    Friend WithEvents LabelName10 As System.Windows.Forms.Label
+    Friend WithEvents LabelPos10 As System.Windows.Forms.Label
+    Friend WithEvents LabelPos9 As System.Windows.Forms.Label
+    Friend WithEvents LabelPos8 As System.Windows.Forms.Label
+    Friend WithEvents LabelPos7 As System.Windows.Forms.Label
+    Friend WithEvents LabelPos6 As System.Windows.Forms.Label
+    Friend WithEvents LabelPos5 As System.Windows.Forms.Label
+    Friend WithEvents LabelPos4 As System.Windows.Forms.Label
+    Friend WithEvents LabelPos3 As System.Windows.Forms.Label
+    Friend WithEvents LabelPos1 As System.Windows.Forms.Label
+    Friend WithEvents LabelPos2 As System.Windows.Forms.Label
+    Friend WithEvents LabelPos As System.Windows.Forms.Label
+    Friend WithEvents LabelTeam10 As System.Windows.Forms.Label
+    Friend WithEvents LabelTeam9 As System.Windows.Forms.Label
+    Friend WithEvents LabelTeam8 As System.Windows.Forms.Label
+    Friend WithEvents LabelTeam7 As System.Windows.Forms.Label
+    Friend WithEvents LabelTeam6 As System.Windows.Forms.Label
+    Friend WithEvents LabelTeam5 As System.Windows.Forms.Label
+    Friend WithEvents LabelTeam4 As System.Windows.Forms.Label
+    Friend WithEvents LabelTeam3 As System.Windows.Forms.Label
+    Friend WithEvents LabelTeam1 As System.Windows.Forms.Label
+    Friend WithEvents LabelTeam2 As Label
+    Friend WithEvents LabelTeam As Label
+    Friend WithEvents PanelL03 As Panel
+    Friend WithEvents PanelL07 As Panel
+    Friend WithEvents PanelL09 As Panel
+    Friend WithEvents PanelL11 As Panel
+    Friend WithEvents LabelClass As Label
+    Friend WithEvents LabelClass3 As Label
+    Friend WithEvents LabelClass5 As Label
+    Friend WithEvents LabelClass7 As Label
+    Friend WithEvents LabelClass9 As Label
+    Friend WithEvents LabelClass4 As Label
+    Friend WithEvents LabelClass6 As Label
+    Friend WithEvents LabelClass8 As Label
+    Friend WithEvents LabelClass10 As Label
+    Friend WithEvents LabelClass2 As Label
+    Friend WithEvents LabelPos20 As Label
+    Friend WithEvents LabelPos19 As Label
+    Friend WithEvents LabelPos18 As Label
+    Friend WithEvents LabelPos17 As Label
+    Friend WithEvents LabelPos16 As Label
+    Friend WithEvents LabelPos15 As Label
+    Friend WithEvents LabelPos14 As Label
+    Friend WithEvents LabelPos13 As Label
+    Friend WithEvents LabelPos11 As Label
+    Friend WithEvents LabelPos12 As Label
+    Friend WithEvents PanelL13 As Panel
+    Friend WithEvents PanelL14 As Panel
+    Friend WithEvents PanelL15 As Panel
+    Friend WithEvents PanelL17 As Panel
+    Friend WithEvents PanelL19 As Panel
+    Friend WithEvents LabelClass1 As Label
+    Friend WithEvents PanelL01 As Panel
+    Friend WithEvents LabelName11 As Label
+    Friend WithEvents LabelName13 As Label
+    Friend WithEvents LabelName15 As Label
+    Friend WithEvents LabelName17 As Label
+    Friend WithEvents LabelName19 As Label
+    Friend WithEvents LabelName12 As Label
+    Friend WithEvents LabelName14 As Label
+    Friend WithEvents LabelName16 As Label
+    Friend WithEvents LabelName18 As Label
+    Friend WithEvents LabelName20 As Label
+    Friend WithEvents LabelTeam11 As Label
+    Friend WithEvents LabelTeam13 As Label
+    Friend WithEvents LabelTeam15 As Label
+    Friend WithEvents LabelTeam17 As Label
+    Friend WithEvents LabelTeam19 As Label
+    Friend WithEvents LabelTeam12 As Label
+    Friend WithEvents LabelTeam14 As Label
+    Friend WithEvents LabelTeam16 As Label
+    Friend WithEvents LabelTeam18 As Label
+    Friend WithEvents LabelTeam20 As Label
+    Friend WithEvents LabelClass12 As Label
+    Friend WithEvents LabelClass14 As Label
+    Friend WithEvents LabelClass16 As Label
+    Friend WithEvents LabelClass18 As Label
+    Friend WithEvents LabelClass20 As Label
+    Friend WithEvents LabelClass11 As Label
+    Friend WithEvents LabelClass13 As Label
+    Friend WithEvents LabelClass15 As Label
+    Friend WithEvents LabelClass17 As Label
+    Friend WithEvents LabelClass19 As Label
+    Friend WithEvents LabelBestLap12 As Label
+    Friend WithEvents LabelLastLapTime12 As Label
+    Friend WithEvents LabelLap12 As Label
+    Friend WithEvents LabelBestLap14 As Label
+    Friend WithEvents LabelLastLapTime14 As Label
+    Friend WithEvents LabelLap14 As Label
+    Friend WithEvents LabelBestLap16 As Label
+    Friend WithEvents LabelLastLapTime16 As Label
+    Friend WithEvents LabelLap16 As Label
+    Friend WithEvents LabelBestLap18 As Label
+    Friend WithEvents LabelLastLapTime18 As Label
+    Friend WithEvents LabelLap18 As Label
+    Friend WithEvents LabelBestLap20 As Global.System.Windows.Forms.Label
+    Friend WithEvents LabelLastLapTime20 As Global.System.Windows.Forms.Label
+    Friend WithEvents LabelLap20 As Global.System.Windows.Forms.Label
+    Friend WithEvents LabelBestLap11 As Global.System.Windows.Forms.Label
+    Friend WithEvents LabelLastLapTime11 As Global.System.Windows.Forms.Label
+    Friend WithEvents LabelLap11 As Global.System.Windows.Forms.Label
+    Friend WithEvents LabelBestLap13 As Global.System.Windows.Forms.Label
+    Friend WithEvents LabelLastLapTime13 As Global.System.Windows.Forms.Label
+    Friend WithEvents LabelLap13 As Global.System.Windows.Forms.Label
+    Friend WithEvents LabelBestLap15 As Global.System.Windows.Forms.Label
+    Friend WithEvents LabelLastLapTime15 As Global.System.Windows.Forms.Label
+    Friend WithEvents LabelLap15 As Global.System.Windows.Forms.Label
+    Friend WithEvents LabelBestLap17 As Global.System.Windows.Forms.Label
+    Friend WithEvents LabelLastLapTime17 As Global.System.Windows.Forms.Label
+    Friend WithEvents LabelLap17 As Global.System.Windows.Forms.Label
+    Friend WithEvents LabelBestLap19 As Global.System.Windows.Forms.Label
+    Friend WithEvents LabelLastLapTime19 As Global.System.Windows.Forms.Label
+    Friend WithEvents LabelLap19 As Global.System.Windows.Forms.Label
+    Friend WithEvents ContextMenuStripConfig As Global.System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ConfigToolStripMenuItem As Global.System.Windows.Forms.ToolStripMenuItem
 End Class

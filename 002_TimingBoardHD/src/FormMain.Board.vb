@@ -2,7 +2,6 @@ Imports System.Data.SQLite
 Imports System.IO
 
 Partial Public Class FormMain
-    Inherits System.Windows.Forms.Form
 
     Public Sub OpenDB()
         Dim dbFile As String = Path.Combine(My.Application.Info.DirectoryPath, "lap2.db")
