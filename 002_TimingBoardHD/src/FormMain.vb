@@ -85,14 +85,14 @@ Public Class FormMain
     End Sub
 
 
-    Private Sub Form1_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub FormMain_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         ' 画面サイズ保存
         SaveScreenPos()
     End Sub
 
     '========================================================================
     '開始
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub FormMain_Load(sender As Object, e As EventArgs) Handles Me.Load
         Dim ver As FileVersionInfo = FileVersionInfo.GetVersionInfo(Assembly.GetExecutingAssembly.Location)
         Me.Text = Me.Text + "  " + ver.FileVersion
 
@@ -193,7 +193,7 @@ Public Class FormMain
         BoardAllClear()
     End Sub
 
-    Private Sub LabelRaceNo_Click(sender As Object, e As EventArgs) Handles LabelClassName.Click
+    Private Sub LabelClassName_Click(sender As Object, e As EventArgs) Handles LabelClassName.Click
         If DispMode = "all" Then
             DispMode = "class"
         Else
@@ -203,7 +203,7 @@ Public Class FormMain
         TimerUpdateDo()
     End Sub
 
-    Private Sub ToayDataOnlyChange(sender As Object, e As EventArgs) Handles LabelTime.Click
+    Private Sub TodayDataOnlyChange(sender As Object, e As EventArgs) Handles LabelTime.Click
         If TodayDataOnly Then
             TodayDataOnly = False
         Else
