@@ -29,9 +29,9 @@ Public Class CDatabaseRead
     Public Sub New(pMode As Integer)
         _appMode = pMode
         Select Case AppMode
-            Case 0
+            Case AppModeType.amPractice
                 DBFileName = "lap2"
-            Case 1
+            Case AppModeType.amRace
                 DBFileName = "race2"
         End Select
     End Sub
@@ -1242,7 +1242,7 @@ Public Class CDatabaseRead
         GetMailTo = ""
 
         Select Case AppMode
-            Case 0
+            Case AppModeType.amPractice
                 ' mine mode
                 If pSessionID = 0 Then
                     GetMailTo = My.Settings.mailAddress
@@ -1268,7 +1268,7 @@ Public Class CDatabaseRead
                 da.Dispose()
                 dt.Dispose()
 
-            Case 1
+            Case AppModeType.amRace
                 ' race mode
             Case Else
         End Select
@@ -1284,7 +1284,7 @@ Public Class CDatabaseRead
         GetLapHeader = ""
 
         Select Case AppMode
-            Case 0
+            Case AppModeType.amPractice
                 ' mine mode
                 Dim query As String
                 Dim da As SQLiteDataAdapter
@@ -1349,7 +1349,7 @@ Public Class CDatabaseRead
                     dt.Dispose()
                 End If
 
-            Case 1
+            Case AppModeType.amRace
                 ' race mode
         End Select
 
@@ -1390,7 +1390,7 @@ Public Class CDatabaseRead
         GetLapBody = ""
 
         Select Case AppMode
-            Case 0
+            Case AppModeType.amPractice
                 ' mine mode
                 If pSessionID = 0 Then
                     GetLapBody = "LAP 001  00:00.000   0.000" & vbNewLine & _
@@ -1434,7 +1434,7 @@ Public Class CDatabaseRead
                 da.Dispose()
                 dt.Dispose()
 
-            Case 1
+            Case AppModeType.amRace
                 ' race mode
             Case Else
         End Select

@@ -1,7 +1,7 @@
 Imports System.Data.SQLite
 
 ''' <summary>
-''' Write processing to DB. Instance separates from CDatabase_Recalc and reading fucntion.
+''' Write processing to DB, kept apart from the reading functions in CDatabaseRead.
 ''' </summary>
 Public Class CDatabaseWrite
 
@@ -40,9 +40,9 @@ Public Class CDatabaseWrite
         ' Only 0 (practice) and 1 (race) set a file name. AppMode also selects which tables
         ' CreateTables and UpdateTables touch.
         Select Case AppMode
-            Case 0
+            Case CDecoder_Base.AppModeType.amPractice
                 DBFileName = "lap2"                 ' Practice
-            Case 1
+            Case CDecoder_Base.AppModeType.amRace
                 DBFileName = "race2"                ' Race
         End Select
     End Sub
@@ -202,11 +202,11 @@ Public Class CDatabaseWrite
             tCommand.ExecuteNonQuery()
 
             Select Case AppMode
-                Case 0
+                Case CDecoder_Base.AppModeType.amPractice
                     ' Practice
                     tCommand.CommandText = "create table m_tp(tp_no text primary key, driver_name text, driver_name_sub text, team text, class text, mail_add text, password text, time_read integer, data_hide integer)"
                     tCommand.ExecuteNonQuery()
-                Case 1
+                Case CDecoder_Base.AppModeType.amRace
                     ' Race
                     ' ID is same value as Decoder displaied
                     tCommand.CommandText = "create table m_entry(id integer primary key, event_id integer, class_id integer, tp_no text, driver_name text, driver_memo text, driver_team text, mail_add text, cp_order real, cp_heat text, cp_car_no integer, qf_order real, qf_heat text, qf_car_no integer, final_order real, final_heat text, final_car_no integer)"
@@ -302,7 +302,7 @@ Public Class CDatabaseWrite
 
             ' These are race-only tables. A practice file still has DBVer raised below, so the
             ' step is not looked at again.
-            If AppMode = 1 Then
+            If AppMode = CDecoder_Base.AppModeType.amRace Then
                 Using Command As SQLiteCommand = _connection.CreateCommand()
                     Command.CommandText = "alter table result_best add column cont2_best_lap integer"
                     Command.ExecuteNonQuery()
@@ -316,7 +316,7 @@ Public Class CDatabaseWrite
 
 
         If sVer < 122 Then
-            If AppMode = 1 Then
+            If AppMode = CDecoder_Base.AppModeType.amRace Then
                 Using Command As SQLiteCommand = _connection.CreateCommand()
                     ' m_car_no index
                     Command.CommandText = "CREATE INDEX idx_m_car_no_event_id ON m_car_no(event_id);"
@@ -328,7 +328,7 @@ Public Class CDatabaseWrite
 
 
         If sVer < 123 Then
-            If AppMode = 1 Then
+            If AppMode = CDecoder_Base.AppModeType.amRace Then
                 Using Command As SQLiteCommand = _connection.CreateCommand()
                     ' m_suggest_hide
                     Command.CommandText = "create table m_suggest_hide(tp_no text, driver_name text, driver_memo text, driver_team text, primary key(tp_no, driver_name, driver_memo, driver_team))"
@@ -340,7 +340,7 @@ Public Class CDatabaseWrite
 
 
         If sVer < 124 Then
-            If AppMode = 1 Then
+            If AppMode = CDecoder_Base.AppModeType.amRace Then
                 Using Command As SQLiteCommand = _connection.CreateCommand()
                     ' m_class add sort_order column (backfill existing rows with sort_order = id)
                     Command.CommandText = "alter table m_class add column sort_order integer"
@@ -356,7 +356,7 @@ Public Class CDatabaseWrite
 
 
         If sVer < 125 Then
-            If AppMode = 1 Then
+            If AppMode = CDecoder_Base.AppModeType.amRace Then
                 Using Command As SQLiteCommand = _connection.CreateCommand()
                     ' m_final_order
                     Command.CommandText = "create table m_final_order(event_id integer, class_id integer, heat text, col integer, row integer, primary key(event_id, class_id, heat))"
@@ -368,7 +368,7 @@ Public Class CDatabaseWrite
 
 
         If sVer < 126 Then
-            If AppMode = 1 Then
+            If AppMode = CDecoder_Base.AppModeType.amRace Then
                 Using Command As SQLiteCommand = _connection.CreateCommand()
                     ' m_schedule
                     Command.CommandText = "create table m_schedule(event_id integer, seq integer, row_type integer, round_cd integer, round_num integer, class_id integer, heat text, disp_name text, duration_min integer, start_time text, primary key(event_id, seq))"
@@ -383,7 +383,7 @@ Public Class CDatabaseWrite
 
 
         If sVer < 127 Then
-            If AppMode = 1 Then
+            If AppMode = CDecoder_Base.AppModeType.amRace Then
                 Using Command As SQLiteCommand = _connection.CreateCommand()
                     ' m_schedule_conf add event_fingerprint column
                     Command.CommandText = "alter table m_schedule_conf add column event_fingerprint text"
@@ -1664,7 +1664,7 @@ Public Class CDatabaseWrite
             OpenDB_TRS()
             Try
                 ' Race mode runs no statement here; the empty transaction still commits.
-                If AppMode = 0 Then
+                If AppMode = CDecoder_Base.AppModeType.amPractice Then
                     Using tCommand As SQLiteCommand = _connection.CreateCommand()
                         ' Practice
                         tCommand.CommandText = "delete from session_d"
@@ -1677,7 +1677,7 @@ Public Class CDatabaseWrite
                         tCommand.ExecuteNonQuery()
                     End Using
 
-                ElseIf AppMode = 1 Then
+                ElseIf AppMode = CDecoder_Base.AppModeType.amRace Then
                     ' Race
                 End If
             Finally
@@ -1723,7 +1723,7 @@ Public Class CDatabaseWrite
                 End Using
 
                 ' Delete session.
-                If AppMode = 0 Then
+                If AppMode = CDecoder_Base.AppModeType.amPractice Then
 
                     Using tCommand As SQLiteCommand = _connection.CreateCommand()
                         tCommand.Parameters.AddWithValue("@last_session_id", tLastDeleteSessionID)
@@ -1737,7 +1737,7 @@ Public Class CDatabaseWrite
                         tCommand.ExecuteNonQuery()
                     End Using
 
-                ElseIf AppMode = 1 Then
+                ElseIf AppMode = CDecoder_Base.AppModeType.amRace Then
                     ' Race
                 End If
             Finally
