@@ -45,26 +45,22 @@ Public Class CPCInfo
         ' CreateSubKey opens the key, creating it if absent. Only processor entry 0 is read, and
         ' the result is Nothing when the value is missing.
         Dim myKey As RegistryKey = Registry.LocalMachine.CreateSubKey("HARDWARE\DESCRIPTION\System\CentralProcessor\0", RegistryKeyPermissionCheck.ReadSubTree)
-        Dim s = myKey.GetValue("ProcessorNameString")
         Dim cpuName = myKey.GetValue("ProcessorNameString")
         myKey.Close()
         Return cpuName
     End Function
     Public Function GetOSName() As String
-        Dim osName = My.Computer.Info.OSFullName
-        Return osName
+        Return My.Computer.Info.OSFullName
 
     End Function
     Public Function GetTotalPhysicalMemory() As Integer
         ' Bytes divided by 1,000,000. For example, 8,589,934,592 bytes gives 8589.93, which is
         ' rounded to 8590 when returned as Integer.
-        Dim total = My.Computer.Info.TotalPhysicalMemory / 1000000
-        Return total
+        Return My.Computer.Info.TotalPhysicalMemory / 1000000
 
     End Function
     Public Function GetAvailablePhysicalMemory() As Integer
-        Dim a = My.Computer.Info.AvailablePhysicalMemory / 1000000
-        Return a
+        Return My.Computer.Info.AvailablePhysicalMemory / 1000000
 
     End Function
     Public Function GetHostName() As String
@@ -75,7 +71,7 @@ Public Class CPCInfo
     Public Function GetWindowSize() As String
         Dim r As Rectangle = System.Windows.Forms.Screen.PrimaryScreen.Bounds
         ' Primary screen only, for example "1920 x 1080".
-        Return CStr(r.Width.ToString) & " x " & CStr(r.Height.ToString)
+        Return r.Width.ToString & " x " & r.Height.ToString
     End Function
 
 End Class
