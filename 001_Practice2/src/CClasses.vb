@@ -6,7 +6,7 @@ Public Enum DecoderType
 End Enum
 
 Public Class PassingDataMylaps
-    Property ReciveDateTime As DateTime
+    Property ReceiveDateTime As DateTime
     Property DecoderID As Integer
     Property RecordSeqNum As UInt32
     Property TransponderNumber As String
@@ -16,14 +16,14 @@ Public Class PassingDataMylaps
 End Class
 
 Public Class StatusDataMylaps
-    Property ReciveDateTime As DateTime
+    Property ReceiveDateTime As DateTime
     Property DecoderID As Integer
     Property RecordSeqNum As UInt32
     Property NoiseValue As Integer
 End Class
 
 Public Class TimeDataMylaps
-    Property ReciveDateTime As DateTime
+    Property ReceiveDateTime As DateTime
     Property DecoderID As Integer
     Property RecordSeqNum As UInt32
     Property TimeInSeconds As Long

@@ -39,8 +39,8 @@ Public Class CDecoderICTag
     Public Sub New(pMode As AppModeType)
         MyBase.New(pMode)
         ' The timeout check runs on the PC clock every 5 seconds.
-        AddHandler TimerSentGetTimeCmd.Elapsed, Sub(ByVal a, ByVal e) RequestTimeOutChk(NowMsec())
-        TimerSentGetTimeCmd.Interval = 5000
+        AddHandler TimerSendGetTimeCmd.Elapsed, Sub(ByVal a, ByVal e) RequestTimeOutChk(NowMsec())
+        TimerSendGetTimeCmd.Interval = 5000
     End Sub
 
     Private Shared Function NowMsec() As Integer
@@ -102,7 +102,7 @@ Public Class CDecoderICTag
 
         Dim pd As New PassingDataMylaps
         With pd
-            .ReciveDateTime = Now()
+            .ReceiveDateTime = Now()
             .TransponderNumber = pSerialNum
             .TimeInSeconds = pPassTime
             .NumberOfHit = 1
@@ -120,7 +120,7 @@ Public Class CDecoderICTag
         End If
         Me.WriteRawDataFile("データ処理を停止しました。")
 
-        Me.TimerSentGetTimeCmd.Stop()
+        Me.TimerSendGetTimeCmd.Stop()
 
         SerialPortDecoder.Close()
         _DecoderConnected = False

@@ -37,8 +37,8 @@ Public Class CDecoderMylaps
         ' Timer ハンドラー登録
         AddHandler TimerTimeDataProcess.Elapsed, AddressOf TimeDataProcess
         AddHandler TimerStatusDataProcess.Elapsed, Sub(ByVal a, ByVal e) StatusDataProcess()
-        AddHandler TimerSentGetTimeCmd.Elapsed, Sub(ByVal a, ByVal e) SendGetTimeCmd()
-        TimerSentGetTimeCmd.Interval = 5000
+        AddHandler TimerSendGetTimeCmd.Elapsed, Sub(ByVal a, ByVal e) SendGetTimeCmd()
+        TimerSendGetTimeCmd.Interval = 5000
         AddHandler TimerWatchDog.Elapsed, AddressOf WatchDogProcess
         ' A status record must arrive within 8000 ms, or the decoder is reported disconnected.
         TimerWatchDog.Interval = 8000
@@ -80,7 +80,7 @@ Public Class CDecoderMylaps
             ' @を取得した場合
             Dim pd As PassingDataMylaps = New PassingDataMylaps
             With pd
-                .ReciveDateTime = Now()
+                .ReceiveDateTime = Now()
                 .DecoderID = strData.Split(vbTab)(1)
                 .RecordSeqNum = strData.Split(vbTab)(2)
                 .TransponderNumber = strData.Split(vbTab)(3)
@@ -99,7 +99,7 @@ Public Class CDecoderMylaps
             ' #を取得した場合
             Dim sd As StatusDataMylaps = New StatusDataMylaps
             With sd
-                .ReciveDateTime = Now()
+                .ReceiveDateTime = Now()
                 .DecoderID = strData.Split(vbTab)(1)
                 .RecordSeqNum = strData.Split(vbTab)(2)
                 .NoiseValue = strData.Split(vbTab)(3)
@@ -123,7 +123,7 @@ Public Class CDecoderMylaps
             If CInt(strData.Split(vbTab)(3)) = 10 Then
                 Dim td As TimeDataMylaps = New TimeDataMylaps
                 With td
-                    .ReciveDateTime = Now()
+                    .ReceiveDateTime = Now()
                     .DecoderID = strData.Split(vbTab)(1)
                     .RecordSeqNum = strData.Split(vbTab)(2)
                     .TimeInSeconds = CType(CDbl(strData.Split(vbTab)(4)) * 1000, Long)
@@ -565,7 +565,7 @@ L_TIMEOUT:
 
         Me.WriteRawDataFile("データ処理を停止しました。")
 
-        Me.TimerSentGetTimeCmd.Stop()
+        Me.TimerSendGetTimeCmd.Stop()
 
         Me.TimerWatchDog.Stop()
 
@@ -602,7 +602,7 @@ L_TIMEOUT:
 
                     ' 繰り上がりチェック＆再計算リクエスト
                     ' 受取ったタイムデータを渡す(基準時刻に引き算される)
-                    Me.RequestTimeOutChk(CType(dt.TimeInSeconds, Long))
+                    Me.RequestTimeOutChk(dt.TimeInSeconds)
 
                 End If
             End While
@@ -630,7 +630,7 @@ L_TIMEOUT:
                            " Max:" & mNoise.DataMax.ToString() &
                            " Min:" & mNoise.DataMin.ToString() &
                            " Ave:" & mNoise.DataAve.ToString() &
-                           " CN:" & mNoise.DataCont.ToString()
+                           " CN:" & mNoise.DataCount.ToString()
 
     End Sub
 

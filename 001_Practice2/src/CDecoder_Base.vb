@@ -53,7 +53,7 @@ Public Class CDecoder_Base
 
     Protected _startMode As StartModeType
 
-    ReadOnly Property SartMode As StartModeType
+    ReadOnly Property StartMode As StartModeType
         Get
             Return _startMode
         End Get
@@ -293,7 +293,7 @@ Public Class CDecoder_Base
 
     Protected TimerStatusDataProcess As New Timers.Timer
 
-    Protected TimerSentGetTimeCmd As New Timers.Timer
+    Protected TimerSendGetTimeCmd As New Timers.Timer
 
     ' ************************************************************************
     Protected TimerWatchDog As New Timers.Timer
@@ -513,7 +513,7 @@ Public Class CDecoder_Base
                                    pd.TimeInSeconds >= lapDataNow.TimeInSecond Then
 
                                     With pd
-                                        SetPassData(.ReciveDateTime.ToString("yyyy-MM-dd HH:mm:ss.fff"),
+                                        SetPassData(.ReceiveDateTime.ToString("yyyy-MM-dd HH:mm:ss.fff"),
                                                     .TransponderNumber,
                                                     .TimeInSeconds,
                                                     .NumberOfHit,
@@ -565,7 +565,7 @@ Public Class CDecoder_Base
         _raceStatus = RaceStatusType.rsStop
         TimerTimeDataProcess.Stop()
         mMailSender.MailTimerStop()
-        TimerSentGetTimeCmd.Stop()
+        TimerSendGetTimeCmd.Stop()
         RunTimeOutForce()
     End Sub
 
@@ -615,7 +615,7 @@ Public Class CDecoder_Base
             mMailSender.MailTimerStart()
         End If
 
-        TimerSentGetTimeCmd.Start()
+        TimerSendGetTimeCmd.Start()
 
         _raceStatus = RaceStatusType.rsStart
     End Sub
@@ -859,14 +859,14 @@ Public Class CDecoder_Base
     Private Sub PlaySoundAndMarquee(pLapData As LapData, pErrFlg As Boolean)
         Dim driverName As String = ""
         Dim className As String = ""
-        Dim classShortName As String = ""
+        Dim teamName As String = ""
         Dim carNum As Integer = 0
         Dim Attend As Boolean = False
 
         If Me.AppMode = AppModeType.amPractice Then
-            mDB_PassData.GetDriverInfoPractice(pLapData.TPNum.ToString, driverName, className, classShortName, Attend)
+            mDB_PassData.GetDriverInfoPractice(pLapData.TPNum.ToString, driverName, className, teamName, Attend)
         ElseIf Me.AppMode = AppModeType.amRace Then
-            mDB_PassData.GetDriverInfoRace(pLapData.eventID, pLapData.TPNum.ToString, Me._classId, pLapData.heatName, pLapData.roundCd, pLapData.roundNum, driverName, className, classShortName, carNum)
+            mDB_PassData.GetDriverInfoRace(pLapData.eventID, pLapData.TPNum.ToString, Me._classId, pLapData.heatName, pLapData.roundCd, pLapData.roundNum, driverName, className, teamName, carNum)
             Attend = False
         End If
         If Attend And My.Settings.secretMode Then

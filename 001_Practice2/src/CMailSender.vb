@@ -12,14 +12,14 @@ Public Class CMailSender
 
 
     Sub New()
-        AddHandler SendTimer.Tick, AddressOf Me.Timer_Tick
+        AddHandler SendTimer.Tick, AddressOf Me.SendTimer_Tick
         SendTimer.Interval = 100
         AddHandler BWSendMail.DoWork, AddressOf BWSendMail_DoWork
         AddHandler BWSendMail.RunWorkerCompleted, AddressOf BWSendMail_RunWorkerCompleted
 
     End Sub
 
-    Private Sub Timer_Tick(sender As System.Object, e As EventArgs)
+    Private Sub SendTimer_Tick(sender As System.Object, e As EventArgs)
 
         Try
             ' The timer is stopped before the worker starts, so a later Tick cannot call
@@ -39,7 +39,7 @@ Public Class CMailSender
             CType(sender, System.ComponentModel.BackgroundWorker)
         'バックグラウンドで実行する長い処理
         Dim arg As Integer = Fix(e.Argument)
-        Dim result As Integer = TimeConsumingOperation(bw, arg)
+        Dim result As Integer = SendQueuedMails(bw, arg)
         e.Result = result
         If bw.CancellationPending Then
             e.Cancel = True
@@ -56,14 +56,13 @@ Public Class CMailSender
         SendTimer.Start()
     End Sub
 
-    Private Function TimeConsumingOperation(bw As System.ComponentModel.BackgroundWorker, sleepPeriod As Integer) As Integer
+    Private Function SendQueuedMails(bw As System.ComponentModel.BackgroundWorker, sleepPeriod As Integer) As Integer
         Dim result As Integer = 0
 
         While True
             If bw.CancellationPending Then
                 Exit While
             End If
-            Dim MailSend As Boolean = False
             ' Only the IDs present now are sent. IDs queued during this pass wait for the next
             ' tick. A failed send is dequeued and not queued again.
             Dim Count As Integer = MailQ.Count
@@ -105,7 +104,7 @@ Public Class CMailSender
 
     End Function
 
-    Private Function SendMail(ByVal pSesionID As Integer) As Boolean
+    Private Function SendMail(ByVal pSessionID As Integer) As Boolean
 
         If Not System.Net.NetworkInformation.NetworkInterface.GetIsNetworkAvailable Then
             Return False
@@ -120,7 +119,7 @@ Public Class CMailSender
         'LapTimeの送り先アドレスを取得する
         Dim sendFrom As String = My.Settings.mailAddress
         FormMain.mDecoder.mDB_UI_ReadOnly.OpenDBReadOnly()
-        Dim sendTo As String = FormMain.mDecoder.mDB_UI_ReadOnly.GetMailTo(pSesionID)
+        Dim sendTo As String = FormMain.mDecoder.mDB_UI_ReadOnly.GetMailTo(pSessionID)
         FormMain.mDecoder.mDB_UI_ReadOnly.CloseDBReadOnly()
         'POSTデータ(クエリ文字列)を指定
         '「名前=値」の形式で指定し、複数ある場合は「&」で連結する
@@ -137,8 +136,8 @@ Public Class CMailSender
             Return False
         End If
         FormMain.mDecoder.mDB_UI_ReadOnly.OpenDBReadOnly()
-        Header = FormMain.mDecoder.mDB_UI_ReadOnly.GetLapHeader(pSesionID)
-        Text = FormMain.mDecoder.mDB_UI_ReadOnly.GetLapBody(pSesionID)
+        Header = FormMain.mDecoder.mDB_UI_ReadOnly.GetLapHeader(pSessionID)
+        Text = FormMain.mDecoder.mDB_UI_ReadOnly.GetLapBody(pSessionID)
         FormMain.mDecoder.mDB_UI_ReadOnly.CloseDBReadOnly()
         ' Each value is URL encoded, so that an ampersand, equals, plus or percent sign stays in its
         ' field. The mail text is the header directly followed by the body.
@@ -155,7 +154,7 @@ Public Class CMailSender
         Try
             Res = hWC.UploadString(URI, postData)
         Catch ex As Exception
-            My.Computer.FileSystem.WriteAllText("Exception.log", Now.ToString() & " SendMail " & pSesionID & vbCrLf, True, System.Text.Encoding.ASCII)
+            My.Computer.FileSystem.WriteAllText("Exception.log", Now.ToString() & " SendMail " & pSessionID & vbCrLf, True, System.Text.Encoding.ASCII)
             hWC.Dispose()
             Return False
 

@@ -5,7 +5,7 @@ Imports System.Data.SQLite
 ''' noise.db.
 ''' </summary>
 Public Class CNoiseData
-    Public Property DataCont As Integer
+    Public Property DataCount As Integer
     Public Property DataMax As Integer
     Public Property DataMin As Integer
     Public Property DataSum As Integer
@@ -69,25 +69,17 @@ Public Class CNoiseData
     ''' on the same open connection.
     ''' </summary>
     Public Sub TrStart()
-        Try
-            Using cmd As SQLiteCommand = Me.Connection.CreateCommand()
-                cmd.CommandText = "BEGIN;"
-                cmd.ExecuteNonQuery()
-            End Using
-        Catch e As System.Data.SQLite.SQLiteException
-            Throw
-        End Try
+        Using cmd As SQLiteCommand = Me.Connection.CreateCommand()
+            cmd.CommandText = "BEGIN;"
+            cmd.ExecuteNonQuery()
+        End Using
     End Sub
 
     Public Sub TrCommit()
-        Try
-            Using cmd As SQLiteCommand = Me.Connection.CreateCommand()
-                cmd.CommandText = "COMMIT;"
-                cmd.ExecuteNonQuery()
-            End Using
-        Catch e As System.Data.SQLite.SQLiteException
-            Throw
-        End Try
+        Using cmd As SQLiteCommand = Me.Connection.CreateCommand()
+            cmd.CommandText = "COMMIT;"
+            cmd.ExecuteNonQuery()
+        End Using
     End Sub
 
     ''' <summary>
@@ -104,7 +96,6 @@ Public Class CNoiseData
         Using cmd As SQLiteCommand = Me.Connection.CreateCommand()
             cmd.CommandText = "create table noise_data(log_time text, ave integer, min integer, max integer, cnt integer)"
             cmd.ExecuteNonQuery()
-            cmd.Dispose()
         End Using
 
         Me.CloseDB()
@@ -122,9 +113,8 @@ Public Class CNoiseData
             cmd.Parameters.AddWithValue("@ave", Me.DataAve)
             cmd.Parameters.AddWithValue("@min", Me.DataMin)
             cmd.Parameters.AddWithValue("@max", Me.DataMax)
-            cmd.Parameters.AddWithValue("@cnt", Me.DataCont)
+            cmd.Parameters.AddWithValue("@cnt", Me.DataCount)
             cmd.ExecuteNonQuery()
-            cmd.Dispose()
         End Using
 
         Me.TrCommit()
@@ -135,7 +125,7 @@ Public Class CNoiseData
     ''' DataLast is not reset, so the latest reading stays available after a batch ends.
     ''' </summary>
     Public Sub Clear()
-        Me.DataCont = 0
+        Me.DataCount = 0
         Me.DataMax = 0
         Me.DataMin = 0
         Me.DataSum = 0
@@ -190,12 +180,12 @@ Public Class CNoiseData
 
     Public Sub SetData(ByRef pValue As Integer)
         ' The first reading of a batch sets min and max, so the zeros from Clear don't skew them.
-        If Me.DataCont = 0 Then
+        If Me.DataCount = 0 Then
             Me.DataMax = pValue
             Me.DataMin = pValue
         End If
 
-        Me.DataCont = Me.DataCont + 1
+        Me.DataCount = Me.DataCount + 1
         Me.DataSum = Me.DataSum + pValue
         Me.DataLast = pValue
         If pValue > Me.DataMax Then
@@ -206,10 +196,10 @@ Public Class CNoiseData
         End If
 
         ' CInt rounds half to even: a sum of 25 over 2 readings gives 12.
-        Me.DataAve = CInt(Me.DataSum / Me.DataCont)
+        Me.DataAve = CInt(Me.DataSum / Me.DataCount)
 
         ' Every 12th reading writes one row with cnt 12 and starts a new batch.
-        If Me.DataCont >= 12 Then
+        If Me.DataCount >= 12 Then
             Me.Save()
             Me.Clear()
         End If
@@ -218,7 +208,7 @@ Public Class CNoiseData
 
     Public Sub Shutdown()
         ' A partial batch of fewer than 12 readings is written here so it is not lost.
-        If Me.DataCont > 0 Then
+        If Me.DataCount > 0 Then
             Me.Save()
             Me.Clear()
         End If
